@@ -1,0 +1,87 @@
+Option Compare Text
+
+Imports Microsoft.Office.Core
+Imports Outlook = Microsoft.Office.Interop.Outlook
+Imports System.Runtime.InteropServices.Marshal
+Imports System.Windows.Forms
+Imports System.Speech.Synthesis
+Imports System.Threading
+Imports mshtml
+
+Namespace LittleTranslate
+Public Class EditItemContext
+    Friend objItem As Microsoft.Office.Interop.Outlook._MailItem
+    Friend lang As Integer
+    Friend wayOfTranslate As Integer
+    Friend reading As Boolean
+    Friend 翻訳前引用符号変換後文字列 As String
+    Friend selectedText As String
+    Public Sub main()
+        Dim sr As Thread
+        Dim trans0 As String
+
+        ' The blocking wait and the message box run on this worker thread, so main returns at
+        ' once.
+        sr = New Thread(AddressOf Me.editItemContext)
+        sr.Start()
+    End Sub
+    Private Sub editItemContext()
+        Dim trans As String = ""
+        Dim ret As String = ""
+        Try
+            If SndTRansU(selectedText, trans, lang, False, ret) = 0 Then
+                MsgBox(trans, MsgBoxStyle.OkOnly, "試し翻訳の結果(Result)")
+            End If
+        Catch ex As Exception
+            MsgBox("翻訳エラー[Translation Error]" & vbCrLf & "[詳細]" & vbCrLf & ex.Message)
+        End Try
+    End Sub
+    Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
+        ' 0 means success. Any exception leaves 1, and then the caller shows nothing.
+        SndTRansU = 1
+        Dim v As New HTTP_TRANSE_LANG_FRTO
+        Try
+            ' Both ">" and full-width "＞" become "&gt;"; only half-width ">" is restored
+            ' afterwards, so "＞" comes back as ">".
+            word = word.Replace(">", "&gt;")
+            word = word.Replace("＞", "&gt;")
+
+            Dim ret As DeepL.Model.TextResult
+            Dim DeepL_auth_key As String
+            DeepL_auth_key = "YOUR_DEEPL_AUTH_KEY"
+            ' Up to 5 retries, each connection attempt limited to 10 seconds.
+            Dim options As New DeepL.TranslatorOptions() With {
+                .MaximumNetworkRetries = 5,
+                .PerRetryConnectionTimeout = TimeSpan.FromSeconds(10)
+            }
+            Dim translator As New DeepL.Translator(DeepL_auth_key, options)
+            Dim ret2 As Task(Of DeepL.Model.TextResult) = translator.TranslateTextAsync(
+    word,
+    v.getValueFrom(lang),
+    v.getValueTo(lang))
+
+            ' 待機（同期化）
+            ret2.Wait()
+
+            ' スレッドセーフに結果を取得
+            ret = ret2.Result
+            Trans = ret.ToString
+
+            translator.Dispose()
+            ret2.Dispose()
+
+            Trans = Trans.Replace("&gt;", ">")
+
+            ' Option Compare Text makes this check case-insensitive. An unchanged or empty result
+            ' shows as "?" but still returns 0.
+            If Trans = word Or Trans = "" Then
+                Trans = "?"
+            End If
+            SndTRansU = 0
+        Catch ex As Exception
+            SndTRansU = 1
+        End Try
+    End Function
+
+End Class
+End Namespace
