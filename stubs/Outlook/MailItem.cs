@@ -1,5 +1,5 @@
 // Stands in for Outlook (Microsoft.Office.Interop.Outlook): mail items read from .eml files through
-// MimeKit or composed by code; Display writes the composed mail as an .eml file.
+// MimeKit or composed by code; Display writes the composed mail as an .eml file, SaveAs a .msg (MsgKit) or .txt.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -29,6 +29,8 @@ namespace Microsoft.Office.Interop.Outlook
         /// <summary>Outlook's date for "none".</summary>
         static readonly DateTime NoDate = new DateTime(4501, 1, 1);
         static int displayed;
+        /// <summary>The mail as read from its .eml file; null for a composed mail.</summary>
+        MimeMessage source;
 
         public string Subject { get; set; }
         public string Body { get; set; }
@@ -53,6 +55,7 @@ namespace Microsoft.Office.Interop.Outlook
             var sender = message.From.Mailboxes.FirstOrDefault();
             var mail = new MailItem
             {
+                source = message,
                 Subject = message.Subject ?? "",
                 Body = message.TextBody ?? message.HtmlBody ?? "",
                 SenderName = sender == null ? null : string.IsNullOrEmpty(sender.Name) ? sender.Address : sender.Name,
@@ -106,6 +109,21 @@ namespace Microsoft.Office.Interop.Outlook
                 });
                 form.ShowDialog();
             }
+        }
+
+        /// <summary>Saves the mail as an Outlook .msg file (Type 3, the default) or as plain text (any other Type).</summary>
+        public void SaveAs(string Path, object Type = null)
+        {
+            var message = source ?? ToMime();
+            if (Convert.ToInt32(Type ?? 3) != 3)
+            {
+                File.WriteAllText(Path, $"From:\t{SenderName}\r\nSent:\t{SentOn:F}\r\nTo:\t{To}\r\nSubject:\t{Subject}\r\n\r\n{Body}");
+                return;
+            }
+            var eml = new MemoryStream();
+            message.WriteTo(eml);
+            eml.Position = 0;
+            using (var msg = File.Create(Path)) MsgKit.Converter.ConvertEmlToMsg(eml, msg);
         }
 
         MimeMessage ToMime()
