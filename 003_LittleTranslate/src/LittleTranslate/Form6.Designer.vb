@@ -23,7 +23,7 @@ Partial Class Form6
     'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        pbメール受信中 = New ProgressBar()
+        pbメール受信中 = New System.Windows.Forms.ProgressBar()
         lbメッセージ = New Label()
         SuspendLayout()
         ' 
@@ -62,7 +62,7 @@ Partial Class Form6
         PerformLayout()
     End Sub
 
-    Friend WithEvents pbメール受信中 As ProgressBar
+    Friend WithEvents pbメール受信中 As System.Windows.Forms.ProgressBar
     Friend WithEvents lbメッセージ As Label
 End Class
 End Namespace

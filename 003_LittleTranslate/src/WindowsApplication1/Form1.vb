@@ -6,6 +6,7 @@ Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Interop
 Imports TKMP
+Imports ProgressBar = LittleTranslate.ProgressBar
 
 Namespace WindowsApplication1
 Public Class Form1
