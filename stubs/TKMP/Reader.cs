@@ -43,10 +43,13 @@ namespace TKMP.Reader
 
         public string FileName => part.FileName;
 
-        /// <summary>Writes the decoded attachment as folder + FileName.</summary>
+        /// <summary>Writes the decoded attachment as folder + FileName. A Windows folder ("C:\\temp\\") is taken with
+        /// this system's separators, where MONO_IOMAP finds it again when the program opens folder + FileName.</summary>
         public void FileSave(string folder)
         {
-            var path = folder.EndsWith("\\") || folder.EndsWith("/") ? folder + FileName : Path.Combine(folder, FileName);
+            var path = (folder.EndsWith("\\") || folder.EndsWith("/") ? folder + FileName : Path.Combine(folder, FileName))
+                .Replace('\\', Path.DirectorySeparatorChar);
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(path)));
             using (var output = System.IO.File.Create(path)) part.Content.DecodeTo(output);
         }
     }
