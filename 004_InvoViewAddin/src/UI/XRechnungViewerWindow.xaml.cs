@@ -55,7 +55,7 @@ namespace InvoViewAddin.UI
         private string _emailSubject;
         private readonly LogService _logger = new LogService();
 
-        public XRechnungViewerWindow(ParsedXRechnung invoice, string fileName, string emailSubject, string xmlFilePath, bool showRawOnly = false)
+        public XRechnungViewerWindow(ParsedXRechnung invoice, string fileName, string emailSubject, string xmlFilePath, bool showRawXml = false)
         {
             InitializeComponent();
             _invoice = invoice;
@@ -65,7 +65,7 @@ namespace InvoViewAddin.UI
 
             // A null invoice falls back to the raw-XML view. Every other method that reads
             // _invoice returns early on null for the same reason.
-            if (showRawOnly || invoice == null)
+            if (showRawXml || invoice == null)
             {
                 // Nur Rohdaten-XML anzeigen
                 ShowRawXmlWindow();
