@@ -108,7 +108,8 @@ namespace DevExpress.XtraEditors
             base.Init();
             foreach (var b in Properties.Buttons)
             {
-                var button = new Button { Text = b.Label, Dock = DockStyle.Right, Width = 20, Cursor = Cursors.Default, TabStop = false };
+                // A Label, as Mono draws no text on a button as low as a text box.
+                var button = new Label { Text = b.Label, Dock = DockStyle.Right, Width = 18, BorderStyle = BorderStyle.FixedSingle, TextAlign = ContentAlignment.MiddleCenter, Cursor = Cursors.Default };
                 button.Click += (s, e) => PerformClick(b);
                 Controls.Add(button);
             }
@@ -122,17 +123,17 @@ namespace DevExpress.XtraEditors
 
         public virtual void ShowPopup() { }
 
-        // Shows a drop-down window under the editor; it closes when it loses the focus.
+        // Shows a drop-down window under the editor; it hides when it loses the focus.
         internal void Drop(Form popup)
         {
-            if (popup.Owner == null)
+            if (popup.FormBorderStyle != FormBorderStyle.None)
             {
                 popup.FormBorderStyle = FormBorderStyle.None;
                 popup.StartPosition = FormStartPosition.Manual;
                 popup.ShowInTaskbar = false;
-                popup.Owner = FindForm();
                 popup.Deactivate += (s, e) => popup.Hide();
             }
+            popup.Owner = FindForm();
             popup.Location = PointToScreen(new Point(0, Height));
             popup.Show();
         }
@@ -149,14 +150,20 @@ namespace DevExpress.XtraEditors
         protected override object ParseText(string text) => DateTime.TryParse(text, out var d) ? (object)d : null;
         protected override bool ParsesWhileTyping => false;
 
+        MonthCalendar calendar;
+        Form calendarWindow;
+
         public override void ShowPopup()
         {
-            var calendar = new MonthCalendar { MaxSelectionCount = 1 };
+            if (calendarWindow == null)
+            {
+                calendar = new MonthCalendar { MaxSelectionCount = 1 };
+                calendarWindow = new Form { ClientSize = calendar.Size };
+                calendarWindow.Controls.Add(calendar);
+                calendar.DateSelected += (s, e) => { EditValue = e.Start; calendarWindow.Hide(); };
+            }
             if (EditValue is DateTime d) calendar.SetDate(d);
-            var popup = new Form { ClientSize = calendar.Size };
-            popup.Controls.Add(calendar);
-            calendar.DateSelected += (s, e) => { EditValue = e.Start; popup.Close(); };
-            Drop(popup);
+            Drop(calendarWindow);
         }
     }
 

@@ -16,15 +16,16 @@ using DevExpress.XtraGrid.Views.Grid;
 namespace DevExpress.XtraGrid
 {
     /// <summary>
-    /// The grid: a DataGridView bound to DataSource, with one column for each visible column of MainView,
-    /// in VisibleIndex order, and one button column for each button of a column's button editor.
-    /// A row handle is the row's index in the bound list, as in the DataGridView.
+    /// The grid: a DataGridView in virtual mode over the list of DataSource (a DataTable's DefaultView), with one
+    /// column for each visible column of MainView, in VisibleIndex order, and one button column for each button of a
+    /// column's button editor. A row handle is the row's index in that list. With a NewItemRowPosition an editable
+    /// grid has one more, empty row: a value entered there adds a row to the list (InitNewRow first).
     /// </summary>
     public class GridControl : DataGridView, ISupportInitialize
     {
         public GridControl()
         {
-            AutoGenerateColumns = false;
+            VirtualMode = true;
             AllowUserToAddRows = false;
             AllowUserToDeleteRows = false;
             MultiSelect = false;
@@ -40,24 +41,91 @@ namespace DevExpress.XtraGrid
         public List<RepositoryItem> RepositoryItems { get; } = new List<RepositoryItem>();
         public List<BaseView> ViewCollection { get; } = new List<BaseView>();
 
+        object dataSource;
+        IBindingList boundList;
+        public new object DataSource
+        {
+            get => dataSource;
+            set
+            {
+                if (boundList != null) boundList.ListChanged -= OnListChanged;
+                dataSource = value;
+                boundList = List as IBindingList;
+                if (boundList != null) boundList.ListChanged += OnListChanged;
+                ShowRows();
+            }
+        }
+
+        internal IList List => ListBindingHelper.GetList(dataSource) as IList;
+
+        void OnListChanged(object sender, ListChangedEventArgs e) => ShowRows();
+
+        void ShowRows()
+        {
+            if (ColumnCount == 0) return;
+            bool newItemRow = !ReadOnly && view.OptionsView.NewItemRowPosition != NewItemRowPosition.None && boundList != null && boundList.AllowNew;
+            RowCount = (List?.Count ?? 0) + (newItemRow ? 1 : 0);
+            Invalidate();
+        }
+
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() => Build();
+
+        // Typed text goes to the row as it is: GridView.SetValue converts it to the field's type.
+        class TextCell : DataGridViewTextBoxCell
+        {
+            public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle,
+                TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter) => formattedValue;
+        }
 
         internal void Build()
         {
             Columns.Clear();
             ReadOnly = !view.OptionsBehavior.Editable || view.OptionsBehavior.ReadOnly;
-            AllowUserToAddRows = !ReadOnly && view.OptionsView.NewItemRowPosition != NewItemRowPosition.None;
             RowHeadersVisible = view.OptionsView.ShowIndicator;
             ColumnHeadersVisible = view.OptionsView.ShowColumnHeaders;
             foreach (var c in view.Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex))
             {
-                Columns.Add(new DataGridViewTextBoxColumn { Name = c.Name, DataPropertyName = c.FieldName, HeaderText = c.Caption, Width = c.Width, Tag = c });
+                Columns.Add(new DataGridViewTextBoxColumn { Name = c.Name, HeaderText = c.Caption, Width = c.Width, Tag = c, CellTemplate = new TextCell(), SortMode = DataGridViewColumnSortMode.NotSortable });
                 if (c.ColumnEdit is RepositoryItemButtonEdit edit)
                     foreach (var b in edit.Buttons)
                         Columns.Add(new DataGridViewButtonColumn { Text = b.Label, UseColumnTextForButtonValue = true, ToolTipText = b.ToolTip, Width = 24, Tag = (edit, b) });
             }
+            ShowRows();
         }
+
+        protected override void OnCellValueNeeded(DataGridViewCellValueEventArgs e)
+        {
+            base.OnCellValueNeeded(e);
+            var row = view.GetRow(e.RowIndex);
+            if (row != null && Columns[e.ColumnIndex].Tag is GridColumn column) e.Value = GridView.Field(row, column.FieldName)?.GetValue(row);
+        }
+
+        // A wrong entry (a number that doesn't parse) is refused.
+        protected override void OnCellValuePushed(DataGridViewCellValueEventArgs e)
+        {
+            base.OnCellValuePushed(e);
+            if (!(Columns[e.ColumnIndex].Tag is GridColumn column)) return;
+            bool adding = e.RowIndex == List.Count;
+            try
+            {
+                if (adding)
+                {
+                    boundList.AddNew();
+                    view.OnInitNewRow(new InitNewRowEventArgs(e.RowIndex));
+                }
+                view.SetValue(e.RowIndex, column, e.Value);
+                if (adding) (view.GetRow(e.RowIndex) as IEditableObject)?.EndEdit();
+            }
+            catch (Exception x) when (x is FormatException || x is InvalidCastException || x is OverflowException || x is ArgumentException)
+            {
+                if (adding) (view.GetRow(e.RowIndex) as IEditableObject)?.CancelEdit();
+            }
+        }
+
+        // Any other failure keeps the cell in edit mode, without the DataGridView's message box.
+        protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e)
+            => base.OnDataError(false, e);
 
         // The display text is the column's DisplayFormat applied to the value, then CustomColumnDisplayText.
         protected override void OnCellFormatting(DataGridViewCellFormattingEventArgs e)
@@ -70,35 +138,10 @@ namespace DevExpress.XtraGrid
             e.FormattingApplied = true;
         }
 
-        // Typed numbers may carry the display format's currency symbol or group separators; empty text is no value.
-        protected override void OnCellParsing(DataGridViewCellParsingEventArgs e)
-        {
-            base.OnCellParsing(e);
-            if (!(e.Value is string text) || e.DesiredType == typeof(string) || e.DesiredType == typeof(object)) return;
-            if (text.Trim() == "")
-                e.Value = DBNull.Value;
-            else if (Type.GetTypeCode(e.DesiredType) >= TypeCode.SByte && Type.GetTypeCode(e.DesiredType) <= TypeCode.Decimal
-                && double.TryParse(text, NumberStyles.Any, CultureInfo.CurrentCulture, out var number))
-                e.Value = Convert.ChangeType(number, e.DesiredType);
-            else return;
-            e.ParsingApplied = true;
-        }
-
-        // A wrong entry is refused without the DataGridView's message box.
-        protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e)
-            => base.OnDataError(false, e);
-
         protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
         {
             base.OnCellValueChanged(e);
             if (e.RowIndex >= 0) view.OnCellValueChanged();
-        }
-
-        // Typing into the new-item row adds a row to the bound list; InitNewRow then fills its defaults.
-        protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
-        {
-            base.OnUserAddedRow(e);
-            view.OnInitNewRow(new InitNewRowEventArgs(e.Row.Index));
         }
 
         protected override void OnCellMouseClick(DataGridViewCellMouseEventArgs e)
@@ -219,32 +262,47 @@ namespace DevExpress.XtraGrid.Views.Grid
         internal void OnInitNewRow(InitNewRowEventArgs e) => InitNewRow?.Invoke(this, e);
         internal void OnCellValueChanged() => CellValueChanged?.Invoke(this, EventArgs.Empty);
 
-        IList Rows => GridControl == null ? null : ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember) as IList;
-
         public int FocusedRowHandle
         {
             get
             {
                 var cell = GridControl?.CurrentCell;
-                if (cell == null) return InvalidRowHandle;
-                return GridControl.Rows[cell.RowIndex].IsNewRow ? NewItemRowHandle : cell.RowIndex;
+                if (cell == null || GridControl.List == null) return InvalidRowHandle;
+                return cell.RowIndex < GridControl.List.Count ? cell.RowIndex : NewItemRowHandle;
             }
         }
 
         public bool IsEditing => GridControl != null && GridControl.IsCurrentCellInEditMode;
 
-        /// <summary>The bound item of the row, a DataRowView for a DataTable; null for no such row.</summary>
+        /// <summary>The item of the row, a DataRowView for a DataTable; null for no such row.</summary>
         public object GetRow(int rowHandle)
         {
-            var rows = Rows;
+            var rows = GridControl?.List;
             return rows != null && rowHandle >= 0 && rowHandle < rows.Count ? rows[rowHandle] : null;
+        }
+
+        internal static PropertyDescriptor Field(object row, string fieldName) => TypeDescriptor.GetProperties(row)[fieldName];
+
+        // Typed text becomes the field's type; a number may carry the currency symbol and group separators.
+        internal void SetValue(int rowHandle, GridColumn column, object value)
+        {
+            var row = GetRow(rowHandle);
+            var field = row == null ? null : Field(row, column.FieldName);
+            if (field == null) return;
+            var type = Nullable.GetUnderlyingType(field.PropertyType) ?? field.PropertyType;
+            if (value is string text && type != typeof(string) && type != typeof(object))
+            {
+                if (text.Trim() == "") value = null;
+                else if (Type.GetTypeCode(type) >= TypeCode.SByte && Type.GetTypeCode(type) <= TypeCode.Decimal)
+                    value = Convert.ChangeType(double.Parse(text, NumberStyles.Any, CultureInfo.CurrentCulture), type);
+                else value = Convert.ChangeType(text, type, CultureInfo.CurrentCulture);
+            }
+            field.SetValue(row, value ?? DBNull.Value);
         }
 
         public void SetRowCellValue(int rowHandle, GridColumn column, object value)
         {
-            var row = GetRow(rowHandle);
-            if (row == null) return;
-            TypeDescriptor.GetProperties(row)[column.FieldName].SetValue(row, value ?? DBNull.Value);
+            SetValue(rowHandle, column, value);
             OnCellValueChanged();
         }
 
@@ -252,7 +310,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void DeleteSelectedRows()
         {
             int handle = FocusedRowHandle;
-            if (handle >= 0 && handle < Rows.Count) Rows.RemoveAt(handle);
+            if (handle >= 0) GridControl.List.RemoveAt(handle);
         }
     }
 
