@@ -28,7 +28,7 @@ namespace FEx
 			}
 		}
 
-		public double IVA;		
+		public double IVA { get; set; }
 
 		private bool CheckColumnExist(SQLiteConnection con, string table, string col)
 		{
