@@ -158,7 +158,7 @@ namespace FEx
 				// Id <= 0 means the contact is not stored yet. A new row's NULL id reads as 0, so
 				// it is inserted instead of updated.
 				if (Id <= 0)
-					sqlText = "INSERT INTO contacts (denominazione, ufficio, codiceunico, codicefiscale, indirizzo, comune, provincia, cap, partitaiva, splitpayment) VALUES (:V1, :V2, :V3, :V4, :V5, :V6, :v7, :V8, :V9, :V10)";
+					sqlText = "INSERT INTO contacts (denominazione, ufficio, codiceunico, codicefiscale, indirizzo, comune, provincia, cap, partitaiva, splitpayment) VALUES (:V1, :V2, :V3, :V4, :V5, :V6, :V7, :V8, :V9, :V10)";
 
 				using (SQLiteCommand cmd = new SQLiteCommand(sqlText, con))
 				{
