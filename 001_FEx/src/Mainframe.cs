@@ -122,6 +122,8 @@ namespace FEx
 		public void EnableSave(bool enable)
 		{
 			btnSave.Enabled = enable;
+			// A save can give the invoice its id, which the credit note needs.
+			UpdateCommands();
 		}
 
 		private void UpdateCommands()
