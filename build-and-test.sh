@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 root=$(pwd)
 
 need=()
-for p in mono-complete xvfb xauth dovecot-pop3d python3-aiosmtpd; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
+for p in mono-complete xvfb xauth dovecot-pop3d python3-aiosmtpd libsqlite3-0; do dpkg -s "$p" >/dev/null 2>&1 || need+=("$p"); done
 if [ ${#need[@]} -gt 0 ]; then
   apt-get update -q >/dev/null && DEBIAN_FRONTEND=noninteractive apt-get install -y -q "${need[@]}" >/dev/null || { echo "install failed"; echo "0 passed, 1 failed"; exit 1; }
 fi
