@@ -400,6 +400,7 @@ continue1:
             Dim seconds As TimeSpan = TimeSpan.FromSeconds(10)
             options.MaximumNetworkRetries = retryCount  ' Defaults to 2
             options.PerRetryConnectionTimeout = seconds  ' Defaults to 10 seconds
+            If Settings.Instance.DeepLServerUrl <> "" Then options.ServerUrl = Settings.Instance.DeepLServerUrl
 
             '用語集を取得
             '引数設定

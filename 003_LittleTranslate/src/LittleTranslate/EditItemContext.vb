@@ -54,6 +54,7 @@ Public Class EditItemContext
                 .MaximumNetworkRetries = 5,
                 .PerRetryConnectionTimeout = TimeSpan.FromSeconds(10)
             }
+            If Settings.Instance.DeepLServerUrl <> "" Then options.ServerUrl = Settings.Instance.DeepLServerUrl
             Dim translator As New DeepL.Translator(DeepL_auth_key, options)
             Dim ret2 As Task(Of DeepL.Model.TextResult) = translator.TranslateTextAsync(
     word,

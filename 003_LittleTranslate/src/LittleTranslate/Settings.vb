@@ -62,6 +62,9 @@ Public Class Settings
     Public Property ver As String = ""
     Public Property lic As String = ""
 
+    'DeepL のサーバーアドレス（空: DeepL 自身）
+    Public Property DeepLServerUrl As String = ""
+
     '設定ファイルの移行状態
     Public Property VersionUp As String = ""
 

@@ -147,7 +147,7 @@ Partial Module Module1
 
                     Using stringContent As New StringContent(Encoding.UTF8.GetString(msPost.ToArray), Encoding.UTF8, "application/json")
                         ' Glossary api を呼び出します
-                        Using httpResponse As Task(Of HttpResponseMessage) = httpClient.PostAsync(DeepL_URL, stringContent)
+                        Using httpResponse As Task(Of HttpResponseMessage) = httpClient.PostAsync(If(Settings.Instance.DeepLServerUrl = "", DeepL_URL, Settings.Instance.DeepLServerUrl & "/v2/glossaries"), stringContent)
                             httpResponse.Wait()
 
 
