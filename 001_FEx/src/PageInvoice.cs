@@ -427,7 +427,7 @@ namespace FEx
 								{
 									File.Delete(Path.Combine(Program.CloudFolder, this.Item.FileName + ".p7m"));
 								}
-								File.Copy(xmlPath, Path.Combine(Program.CloudFolder, this.Item.FileName + ".p7m"));
+								File.Copy(this.Item.PathP7M, Path.Combine(Program.CloudFolder, this.Item.FileName + ".p7m"));
 							}
 						}
 						catch (Exception ex)
