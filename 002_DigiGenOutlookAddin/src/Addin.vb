@@ -284,6 +284,16 @@ Public Class Addin
     End Sub
 
     Private Sub RemoveUserInterface()
+        ' The bar goes from the window CreateUserInterface put it on. If it is already gone, the
+        ' lookup throws and the error is ignored.
+        Try
+            If _isForm Then
+                Application.ActiveInspector.CommandBars("DigiGenBar").Delete()
+            Else
+                Application.ActiveExplorer().CommandBars("DigiGenBar").Delete()
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
     Dim _ribbonUI As IRibbonUI
     Public Function GetImageCallBack(control As IRibbonControl) As System.Drawing.Bitmap

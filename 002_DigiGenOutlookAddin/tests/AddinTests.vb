@@ -195,6 +195,14 @@ Public Class AddinTests
     End Sub
 
     <Fact>
+    Public Sub DesconectarQuitaLaBarra()
+        Dim barras = New NetOffice.OutlookApi.Application().ActiveExplorer().CommandBars
+        Assert.NotNull(barras("DigiGenBar"))
+        CType(_addin, IDTExtensibility2).OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, _custom)
+        Assert.Throws(Of ArgumentException)(Function() barras("DigiGenBar"))
+    End Sub
+
+    <Fact>
     Public Sub RegistrarEscribeLasClavesDelComplemento()
         Assert.Empty(Dialogos.Cerrando(Sub() Addin.MyRegisterFunction(GetType(Addin))))
         Dim complemento = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Office\Outlook\AddIns\DigiGenOutlookAddin.Addin")
