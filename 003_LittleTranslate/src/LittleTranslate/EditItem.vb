@@ -538,7 +538,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txRecipient.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxRecipient)
-            form.Invoke(d, New Object() {[text], form})
+            form.txRecipient.Invoke(d, New Object() {[text], form})
         Else
             form.txRecipient.Text = [text]
         End If
@@ -548,7 +548,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txCC.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxCC)
-            form.Invoke(d, New Object() {[text], form})
+            form.txCC.Invoke(d, New Object() {[text], form})
         Else
             form.txCC.Text = [text]
         End If
@@ -558,7 +558,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txSender.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxSender)
-            form.Invoke(d, New Object() {[text], form})
+            form.txSender.Invoke(d, New Object() {[text], form})
         Else
             form.txSender.Text = [text]
         End If
@@ -568,7 +568,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txDeliveryTime.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxDeliveryTime)
-            form.Invoke(d, New Object() {[text], form})
+            form.txDeliveryTime.Invoke(d, New Object() {[text], form})
         Else
             form.txDeliveryTime.Text = [text]
         End If
@@ -578,7 +578,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txOrgn.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxOrgn)
-            form.Invoke(d, New Object() {[text], form})
+            form.txOrgn.Invoke(d, New Object() {[text], form})
         Else
             form.txOrgn.Text = [text]
         End If
@@ -591,7 +591,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txBody.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxBody)
-            form.Invoke(d, New Object() {[text], form})
+            form.txBody.Invoke(d, New Object() {[text], form})
         Else
             form.txBody.Text &= [text]  '末尾に追加
         End If
@@ -601,7 +601,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txOrgnSubj.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxOrgnSubj)
-            form.Invoke(d, New Object() {[text], form})
+            form.txOrgnSubj.Invoke(d, New Object() {[text], form})
         Else
             form.txOrgnSubj.Text = [text]
         End If
@@ -611,7 +611,7 @@ continue1:
         ' InvokeRequiredプロパティを調べてスレッドセーフ呼び出しが必要か判断する。
         If (form.txSubject.InvokeRequired) Then
             Dim d As New SetTextCallback(AddressOf SetTextTxSubject)
-            form.Invoke(d, New Object() {[text], form})
+            form.txSubject.Invoke(d, New Object() {[text], form})
         Else
             form.txSubject.Text = [text]
         End If
