@@ -1,6 +1,3 @@
-Option Strict On
-Option Explicit On
-
 Namespace My
     
     'The start: My.Application runs Form1, the default instance, as the main form.
