@@ -1,20 +1,19 @@
 Namespace LittleTranslate
 ''' <summary>
-''' Shows Form6 on its own thread. ShowDialog runs that thread's message loop, so the bar keeps
-''' drawing while the caller works.
+''' Shows Form6 beside the caller's window, on the caller's thread: under Mono a second window thread
+''' shares the one X connection with the first and can hang either. Form6's timer closes it once
+''' ProgressStop is False.
 ''' </summary>
 Public Class ProgressBar
     Public Shared Sub Main(msg As String)
-        Dim th As System.Threading.Thread
-        th = New System.Threading.Thread(New System.Threading.ParameterizedThreadStart(AddressOf showProgressBar))
-        th.Start(msg)
+        showProgressBar(msg)
     End Sub
 
     Private Shared Sub showProgressBar(ByVal msg As Object) '実行するコード
         Dim f As New Form6
         f.settxMessage(msg)
         f.StartPosition = FormStartPosition.CenterScreen
-        f.ShowDialog()
+        f.Show()
 
     End Sub
 End Class
