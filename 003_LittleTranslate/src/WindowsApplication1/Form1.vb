@@ -400,6 +400,8 @@ Public Class Form1
             .Text = "翻訳方法を選択してください"
         End With
         txメール引用文字列.Text = ">"
+        ' Mono gives each TextBox an edit menu of its own, shown on a right click before the ContextMenuStrip.
+        txOrgnSubj.ContextMenu = Nothing : txSubject.ContextMenu = Nothing : txOrgn.ContextMenu = Nothing : txBody.ContextMenu = Nothing
         '
         Settings.LoadFromXmlFile()
         登録チェック()
