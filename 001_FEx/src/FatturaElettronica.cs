@@ -78,7 +78,7 @@ namespace FEx
 		/// </summary>
 		private static string Formato(Contact contact)
 		{
-			return contact.CodiceUnico.Length == 6 ? "FPA12" : "FPR12";
+			return (contact.CodiceUnico ?? "").Length == 6 ? "FPA12" : "FPR12";
 		}
 
 		private static string NameFor(int number)

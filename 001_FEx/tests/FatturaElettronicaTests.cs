@@ -9,6 +9,7 @@ using System.Threading;
 using System.Windows.Forms;
 using System.Xml.Linq;
 using System.Xml.XPath;
+using DevExpress.XtraEditors;
 using Microsoft.Office.Interop.Outlook;
 using MimeKit;
 using Xunit;
@@ -138,6 +139,24 @@ namespace FEx.Tests
 				.Select(r => string.Join("|", r.Elements().Where(e => e.Name != "Natura").Select(e => e.Value))));
 			Assert.Equal("TP02|MP05|2024-04-09|230.00|Banca di Prova|IT60X0542811101000000123456",
 				string.Join("|", body.Element("DatiPagamento").Descendants().Where(e => !e.HasElements).Select(e => e.Value)));
+		}
+
+		[Fact]
+		public void CreateXmlForAPrivateCustomerWithoutOfficeCodeAddressesCode0000000()
+		{
+			Ui.Run(() =>
+			{
+				Contact contact = Contact.New();
+				contact.Denominazione = "Paolo Neri";
+				contact.CodiceFiscale = "NREPLA80A01H501U";
+				contact.Save(Program.Connection);
+				Ui.Named<GridLookUpEdit>((Control)frame.CurrentPage, "glCliente").EditValue = contact.Id;
+			});
+			Command("Crea XML");
+
+			XElement x = XElement.Load(Item.XmlFileName);
+			Assert.Equal("FPR12", (string)x.Attribute("versione"));
+			Assert.Equal("FPR12|0000000", Value(x, "FatturaElettronicaHeader/DatiTrasmissione/FormatoTrasmissione") + "|" + Value(x, "FatturaElettronicaHeader/DatiTrasmissione/CodiceDestinatario"));
 		}
 
 		[Fact]
