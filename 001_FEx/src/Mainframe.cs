@@ -101,7 +101,8 @@ namespace FEx
 		private ToolStripButton AddCommand(string text, Action action)
 		{
 			ToolStripButton button = new ToolStripButton(text);
-			button.Click += (s, e) => action();
+			// The value being typed is taken first, as leaving its field would: the buttons take no focus.
+			button.Click += (s, e) => { this.ValidateChildren(); action(); };
 			Commands.Items.Add(button);
 			return button;
 		}

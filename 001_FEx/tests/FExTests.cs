@@ -281,6 +281,32 @@ namespace FEx.Tests
 		}
 
 		[Fact]
+		public void SaveTakesTheValueStillBeingTypedInALineOrADateField()
+		{
+			long customer = NewCustomer("Arancio", "");
+			long id = NewInvoice(customer, "12", new[] { "Riga", "2", "5" });
+
+			Ui.Run(() =>
+			{
+				Grid.Focus();
+				Grid.CurrentCell = Grid[3, 0];
+				Grid.BeginEdit(true);
+				Grid.EditingControl.Text = "30";
+			});
+			Command("Salva");
+			Assert.Equal(30.0, Invoice.FromId(id).Lines.Rows[0]["price"]);
+
+			DateEdit date = Editor<DateEdit>("fe_scadenza");
+			Ui.Run(() =>
+			{
+				date.Focus();
+				date.Text = new DateTime(2024, 5, 31).ToShortDateString();
+			});
+			Command("Salva");
+			Assert.Equal(new DateTime(2024, 5, 31), Invoice.FromId(id).ScadenzaFattura);
+		}
+
+		[Fact]
 		public void UnsavedChangesPromptCancelKeepsThePage()
 		{
 			Command("Nuova fattura");

@@ -123,6 +123,13 @@ namespace DevExpress.XtraGrid
             }
         }
 
+        // As the grid's own editor does, a value being typed goes to its row when the grid is validated.
+        protected override void OnValidating(CancelEventArgs e)
+        {
+            base.OnValidating(e);
+            if (IsCurrentCellInEditMode) EndEdit();
+        }
+
         // Any other failure keeps the cell in edit mode, without the DataGridView's message box.
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e)
             => base.OnDataError(false, e);
