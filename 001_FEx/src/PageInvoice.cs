@@ -406,7 +406,7 @@ namespace FEx
 							System.Diagnostics.ProcessStartInfo pri = new System.Diagnostics.ProcessStartInfo();
 							pri.CreateNoWindow = false;
 							pri.UseShellExecute = false;
-							pri.FileName = Path.GetFileName(Properties.Settings.Default.DikePath);
+							pri.FileName = Properties.Settings.Default.DikePath;
 							pri.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal;
 							pri.Arguments = args;
 							pri.WorkingDirectory = Path.GetDirectoryName(Properties.Settings.Default.DikePath);

@@ -83,7 +83,7 @@ namespace FEx.Tests
 
 		public void Dispose()
 		{
-			Properties.Settings.Default.UseDike = false;
+			Properties.Settings.Default["UseDike"] = false;
 			RunningOutlook.Reset();
 			Ui.Answering("No", () => frame.Close());
 			Directory.Delete(folder, true);
@@ -231,26 +231,17 @@ namespace FEx.Tests
 		[Fact]
 		public void WithDikeTheSignerGetsTheThreePathsAndItsFileGoesToTheCloud()
 		{
-			// The external signer, found on the PATH: records its arguments and writes the second.
+			// The external signer, in a folder off the PATH: records its arguments and writes the second.
 			string dir = Path.Combine(folder, "firma digitale");
 			string script = Path.Combine(dir, "dike.sh");
 			string args = Path.Combine(folder, "args.txt");
 			Directory.CreateDirectory(dir);
 			File.WriteAllText(script, "#!/bin/sh\nprintf '%s\\n' \"$@\" > '" + args + "'\necho firmato > \"$2\"\n");
 			Process.Start("chmod", "+x '" + script + "'").WaitForExit();
-			string path = Environment.GetEnvironmentVariable("PATH");
-			Environment.SetEnvironmentVariable("PATH", dir + Path.PathSeparator + path);
-			Properties.Settings.Default.UseDike = true;
-			Properties.Settings.Default.DikePath = script;
-			try
-			{
-				Command("Crea XML");
-				Command("Firma");
-			}
-			finally
-			{
-				Environment.SetEnvironmentVariable("PATH", path);
-			}
+			Properties.Settings.Default["UseDike"] = true;
+			Properties.Settings.Default["DikePath"] = script;
+			Command("Crea XML");
+			Command("Firma");
 
 			Invoice item = Item;
 			Assert.Equal(new[] { item.XmlFileName, item.PathP7M, item.LogFileName }, File.ReadAllLines(args));

@@ -1,8 +1,8 @@
 namespace FEx.Properties
 {
 	/// <summary>
-	/// User settings of the program, kept in app.config: UseDike chooses the external signing
-	/// program at DikePath instead of the built-in signature.
+	/// Application settings of the program, kept in app.config (FEx.exe.config): UseDike chooses
+	/// the external signing program at DikePath instead of the built-in signature.
 	/// </summary>
 	internal sealed partial class Settings : System.Configuration.ApplicationSettingsBase
 	{
@@ -13,20 +13,18 @@ namespace FEx.Properties
 			get { return defaultInstance; }
 		}
 
-		[System.Configuration.UserScopedSetting()]
+		[System.Configuration.ApplicationScopedSetting()]
 		[System.Configuration.DefaultSettingValue("False")]
 		public bool UseDike
 		{
 			get { return (bool)this["UseDike"]; }
-			set { this["UseDike"] = value; }
 		}
 
-		[System.Configuration.UserScopedSetting()]
+		[System.Configuration.ApplicationScopedSetting()]
 		[System.Configuration.DefaultSettingValue("")]
 		public string DikePath
 		{
 			get { return (string)this["DikePath"]; }
-			set { this["DikePath"] = value; }
 		}
 	}
 }
