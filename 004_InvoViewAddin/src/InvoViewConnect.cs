@@ -333,15 +333,14 @@ namespace InvoViewAddin
                 attachmentInfo.Attachment.SaveAsFile(tempPath);
 
                 // A null invoice together with showRawXml true tells the window to show only the
-                // file contents.
-                var viewer = new XRechnungViewerWindow(
+                // file contents: it opens them in a window of its own and closes itself, so it is
+                // not shown here.
+                new XRechnungViewerWindow(
                     null,
                     attachmentInfo.FileName,
                     mailItem.Subject,
                     tempPath,
                     showRawXml: true);
-
-                viewer.Show();
             }
             catch (Exception ex)
             {
