@@ -28,9 +28,13 @@ for proj in */tests/*.csproj */tests/*.vbproj; do
   [ -f "$dll" ] || continue
   if [ -f "$part/tests/start-servers.sh" ]; then bash "$part/tests/start-servers.sh" || failed=$((failed + 1)); fi
   echo "== test $dll"
-  # Every run starts from an empty home: settings and application data are created anew.
-  home=$(mktemp -d)
-  (cd "$(dirname "$dll")" && HOME=$home timeout 1500 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$root/$dll" -noshadow -nocolor -parallel none -xml "$results/$part.xml")
+  # Every run starts from an empty home: settings and application data are created anew. Now and then
+  # Mono can't open the new Xvfb's display and the run gives no results: it is then run once more.
+  for attempt in 1 2; do
+    home=$(mktemp -d)
+    (cd "$(dirname "$dll")" && HOME=$home timeout 1500 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$root/$dll" -noshadow -nocolor -parallel none -xml "$results/$part.xml")
+    [ -f "$results/$part.xml" ] && break
+  done
   if [ -f "$results/$part.xml" ]; then
     read -r p f < <(python3 - "$results/$part.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
