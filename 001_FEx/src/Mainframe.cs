@@ -102,6 +102,7 @@ namespace FEx
 		{
 			ToolStripButton button = new ToolStripButton(text);
 			// The value being typed is taken first, as leaving its field would: the buttons take no focus.
+			// ValidateChildren, as Mono has no ContainerControl.Validate.
 			button.Click += (s, e) => { this.ValidateChildren(); action(); };
 			Commands.Items.Add(button);
 			return button;
