@@ -68,6 +68,7 @@ namespace InvoViewAddin.Tests
             Assert.Equal((90.00m, 17.10m, 107.10m, 107.10m, 0m),
                 (invoice.TotalNet, invoice.TotalVat, invoice.TotalGross, invoice.PayableAmount, invoice.TotalDiscount));
             Assert.Equal("Lieferung frei Haus.\nBitte Rechnungsnummer angeben.", invoice.Notes);
+            Assert.Equal("plus 19% Umsatzsteuer:", invoice.VatLabel);
 
             var paper = Assert.Single(invoice.LineItems);
             Assert.Equal(("10", "Druckerpapier A4", "80 g/m², weiß", 20m, "Stück", 4.50m, 90.00m),
@@ -87,6 +88,26 @@ namespace InvoViewAddin.Tests
             var line = Assert.Single(credit.LineItems);
             Assert.Equal(("Regalboden, beschädigt", 2m, "Stück", 25.00m, 50.00m),
                 (line.Description, line.Quantity, line.Unit, line.UnitPrice, line.LineAmount));
+        }
+
+        [Fact]
+        public void TheTaxLineShowsTheInvoicesRates()
+        {
+            var path = Path.Combine(Path.GetTempPath(), $"invoice_{Guid.NewGuid():N}.xml");
+            File.WriteAllText(path, "<?xml version=\"1.0\"?><Invoice xmlns=\"urn:oasis:names:specification:ubl:schema:xsd:Invoice-2\" " +
+                "xmlns:cac=\"urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2\" xmlns:cbc=\"urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2\">" +
+                "<cbc:ID>RE-7</cbc:ID><cbc:DocumentCurrencyCode>EUR</cbc:DocumentCurrencyCode><cac:TaxTotal><cbc:TaxAmount currencyID=\"EUR\">26.00</cbc:TaxAmount>" +
+                "<cac:TaxSubtotal><cbc:TaxableAmount currencyID=\"EUR\">100.00</cbc:TaxableAmount><cbc:TaxAmount currencyID=\"EUR\">7.00</cbc:TaxAmount><cac:TaxCategory><cbc:ID>AA</cbc:ID><cbc:Percent>7</cbc:Percent></cac:TaxCategory></cac:TaxSubtotal>" +
+                "<cac:TaxSubtotal><cbc:TaxableAmount currencyID=\"EUR\">100.00</cbc:TaxableAmount><cbc:TaxAmount currencyID=\"EUR\">19.00</cbc:TaxAmount><cac:TaxCategory><cbc:ID>S</cbc:ID><cbc:Percent>19</cbc:Percent></cac:TaxCategory></cac:TaxSubtotal>" +
+                "</cac:TaxTotal></Invoice>");
+            try
+            {
+                Assert.Equal("plus 7% / 19% Umsatzsteuer:", Parser.ParseFromFile(path).VatLabel);
+            }
+            finally
+            {
+                File.Delete(path);
+            }
         }
 
         [Fact]

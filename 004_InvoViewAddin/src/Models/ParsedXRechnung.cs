@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 namespace InvoViewAddin.Models
 {
     /// <summary>
@@ -44,6 +45,10 @@ namespace InvoViewAddin.Models
         public decimal TotalGross { get; set; }
         public decimal PayableAmount { get; set; }
         public decimal TotalDiscount { get; set; }
+        /// <summary>
+        /// The VAT rates of the invoice's tax breakdown, each once, in document order.
+        /// </summary>
+        public List<decimal> VatRates { get; set; } = new List<decimal>();
         public string PaymentTerms { get; set; } = "";
         public string Notes { get; set; } = "";
         public string DetectedFormat { get; set; } = "";
@@ -63,5 +68,9 @@ namespace InvoViewAddin.Models
         public string FormattedTotalVat => $"{TotalVat:N2} {Currency}";
         public string FormattedTotalGross => $"{TotalGross:N2} {Currency}";
         public string FormattedPayableAmount => $"{PayableAmount:N2} {Currency}";
+        /// <summary>
+        /// The label of the tax line, e.g. "plus 7% Umsatzsteuer:"; several rates are joined with " / ".
+        /// </summary>
+        public string VatLabel => VatRates.Count == 0 ? "plus Umsatzsteuer:" : $"plus {string.Join(" / ", VatRates.Select(r => $"{r:0.##}%"))} Umsatzsteuer:";
     }
 }

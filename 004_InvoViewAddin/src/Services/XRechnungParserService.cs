@@ -101,6 +101,8 @@ namespace InvoViewAddin.Services
             var taxAmounts = root.Elements(Cac + "TaxTotal").Select(t => t.Element(Cbc + "TaxAmount")).Where(t => t != null).ToList();
             var taxAmount = taxAmounts.FirstOrDefault(t => (string)t.Attribute("currencyID") == invoice.Currency) ?? taxAmounts.FirstOrDefault();
             invoice.TotalVat = Amount(taxAmount?.Value);
+            invoice.VatRates = root.Elements(Cac + "TaxTotal").Elements(Cac + "TaxSubtotal")
+                .Select(s => Text(s, Cac + "TaxCategory", Cbc + "Percent")).Where(p => p.Length > 0).Select(Amount).Distinct().ToList();
 
             var lineName = isCreditNote ? "CreditNoteLine" : "InvoiceLine";
             var quantityName = isCreditNote ? "CreditedQuantity" : "InvoicedQuantity";
@@ -181,6 +183,8 @@ namespace InvoViewAddin.Services
             var taxAmounts = totals?.Elements(Ram + "TaxTotalAmount").ToList() ?? new List<XElement>();
             var taxAmount = taxAmounts.FirstOrDefault(t => (string)t.Attribute("currencyID") == invoice.Currency) ?? taxAmounts.FirstOrDefault();
             invoice.TotalVat = Amount(taxAmount?.Value);
+            invoice.VatRates = transaction.Elements(Ram + "ApplicableHeaderTradeSettlement").Elements(Ram + "ApplicableTradeTax")
+                .Select(t => Text(t, Ram + "RateApplicablePercent")).Where(p => p.Length > 0).Select(Amount).Distinct().ToList();
 
             foreach (var line in transaction.Elements(Ram + "IncludedSupplyChainTradeLineItem"))
             {

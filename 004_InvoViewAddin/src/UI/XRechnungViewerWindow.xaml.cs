@@ -260,8 +260,8 @@ namespace InvoViewAddin.UI
                 // Gesamtbetrag Netto
                 TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Netto:", $"{invoice.TotalNet:N2} EUR", bgColor1, false, tableWidth));
 
-                // plus 19% Umsatzsteuer
-                TotalsPanel.Children.Add(CreateTotalRow("plus 19% Umsatzsteuer:", $"{invoice.TotalVat:N2} EUR", Brushes.White, false, tableWidth));
+                // plus Umsatzsteuer mit dem Steuersatz der Rechnung
+                TotalsPanel.Children.Add(CreateTotalRow(invoice.VatLabel, $"{invoice.TotalVat:N2} EUR", Brushes.White, false, tableWidth));
 
                 // Gesamtbetrag Brutto
                 TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Brutto:", $"{invoice.TotalGross:N2} EUR", bgColor1, true, tableWidth));
@@ -574,9 +574,9 @@ namespace InvoViewAddin.UI
 
                 y += totalsRowHeight;
 
-                // plus 19% Umsatzsteuer
+                // plus Umsatzsteuer mit dem Steuersatz der Rechnung
                 gfx.DrawRectangle(XBrushes.White, leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("plus 19% Umsatzsteuer:", fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
+                gfx.DrawString(_invoice.VatLabel, fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
                 gfx.DrawString($"{_invoice.TotalVat:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
 
                 y += totalsRowHeight;
