@@ -432,6 +432,16 @@ namespace InvoViewAddin.UI
             double leftPad = 42;
             double y = 28;
 
+            // Was nicht mehr über die Fußzeile (100 Punkte über dem unteren Rand) passt, kommt auf eine
+            // neue Seite; die Fußzeile steht auf der letzten Seite.
+            void NewPageIfBelowFooter(double bottom)
+            {
+                if (bottom <= pageHeight - 110) return;
+                gfx.Dispose();
+                gfx = XGraphics.FromPdfPage(document.AddPage());
+                y = 28;
+            }
+
             // Firmeninformation oben
             // Position nach unten verschieben (um Logo-Höhe ~70 Points)
             y += 70;
@@ -521,6 +531,7 @@ namespace InvoViewAddin.UI
                 // The row height is 32 when a sub-description is present and 20 otherwise. The
                 // description is drawn at y + 12 and the sub-description 12 points lower.
                 double currentRowHeight = hasSubDesc ? 32 : 20;
+                NewPageIfBelowFooter(y + currentRowHeight);
 
                 var rowBrush = i % 2 == 1 ? new XSolidBrush(XColor.FromArgb(0xED, 0xED, 0xED)) : XBrushes.White;
 
@@ -564,6 +575,8 @@ namespace InvoViewAddin.UI
             y += 10;
             double totalsWidth = colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3];
             double totalsRowHeight = 22;
+            // Summen und Bemerkung bleiben beisammen.
+            NewPageIfBelowFooter(y + 3 * totalsRowHeight + 34);
 
             if (_invoice.TotalVat > 0)
             {
@@ -654,8 +667,8 @@ namespace InvoViewAddin.UI
                 fy += 11;
             }
 
-            // Seite 1 unten - X immer im Zentrum (pageWidth / 2)
-            gfx.DrawString("Seite 1 von 1", fontFooter, XBrushes.Gray, pageWidth / 2, pageHeight - 25, XStringFormats.TopCenter);
+            // Seitenzahl unten - X immer im Zentrum (pageWidth / 2)
+            gfx.DrawString($"Seite {document.PageCount} von {document.PageCount}", fontFooter, XBrushes.Gray, pageWidth / 2, pageHeight - 25, XStringFormats.TopCenter);
 
             // The graphics object is disposed before Save so all drawing is written to the page.
             gfx.Dispose();
