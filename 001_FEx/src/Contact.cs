@@ -80,6 +80,12 @@ namespace FEx
 					cmd.ExecuteNonQuery();
 				}
 
+				// The cached row goes too, found by id as FromId finds it.
+				foreach (DataRow r in Contacts.Select("id=" + Id))
+				{
+					Contacts.Rows.Remove(r);
+				}
+
 				return true;
 			}
 			catch (Exception ex)

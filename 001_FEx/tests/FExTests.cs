@@ -357,6 +357,15 @@ namespace FEx.Tests
 		}
 
 		[Fact]
+		public void DeletedCustomerLeavesTheCustomerList()
+		{
+			long customer = NewCustomer("Marrone", "");
+
+			Ui.Run(() => Assert.True(Contact.FromId(customer).Delete()));
+			Assert.Null(Contact.FromId(customer));
+		}
+
+		[Fact]
 		public void DeletingACustomerUsedByAnInvoiceIsRefused()
 		{
 			long customer = NewCustomer("Viola", "");
