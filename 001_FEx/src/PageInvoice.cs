@@ -414,11 +414,17 @@ namespace FEx
 							{
 								using (System.Diagnostics.Process s = System.Diagnostics.Process.Start(pri))
 								{
-									// This blocks the UI thread until the signer exits.
+									// This blocks the UI thread until the signer exits; one that ends in an
+									// error has signed nothing.
 									s.WaitForExit();
+									if (s.ExitCode != 0) return false;
 								}
 							}
-							catch { }
+							catch (Exception ex)
+							{
+								Program.Log(ex);
+								return false;
+							}
 							if (!string.IsNullOrEmpty(Program.CloudFolder))
 							{
 								// File.Copy without overwrite throws when the target exists, so
@@ -429,6 +435,7 @@ namespace FEx
 								}
 								File.Copy(this.Item.PathP7M, Path.Combine(Program.CloudFolder, this.Item.FileName + ".p7m"));
 							}
+							return true;
 						}
 						catch (Exception ex)
 						{

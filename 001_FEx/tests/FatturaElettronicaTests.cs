@@ -229,7 +229,7 @@ namespace FEx.Tests
 		}
 
 		[Fact]
-		public void WithDikeTheSignerGetsTheThreePathsAndItsFileGoesToTheCloud()
+		public void WithDikeTheSignerGetsTheThreePathsItsFileGoesToTheCloudAndASignerThatFailsSignsNothing()
 		{
 			// The external signer, in a folder off the PATH: records its arguments and writes the second.
 			string dir = Path.Combine(folder, "firma digitale");
@@ -241,11 +241,18 @@ namespace FEx.Tests
 			Properties.Settings.Default["UseDike"] = true;
 			Properties.Settings.Default["DikePath"] = script;
 			Command("Crea XML");
-			Command("Firma");
+			Func<bool> sign = () => Ui.Get(() => ((PageInvoice)frame.CurrentPage).SignXML());
+			Assert.True(sign());
 
 			Invoice item = Item;
 			Assert.Equal(new[] { item.XmlFileName, item.PathP7M, item.LogFileName }, File.ReadAllLines(args));
 			Assert.Equal("firmato\n", File.ReadAllText(Path.Combine(folder, "cloud", item.FileName + ".p7m")));
+
+			// Signed once more, the signer now ending in an error, then missing: the earlier .p7m is no signature.
+			File.WriteAllText(script, "#!/bin/sh\nexit 1\n");
+			Assert.False(sign());
+			Properties.Settings.Default["DikePath"] = Path.Combine(dir, "assente.sh");
+			Assert.False(sign());
 		}
 	}
 }
