@@ -227,11 +227,11 @@ namespace FEx
 							PECPassword = Converter.ToString(reader[iN++]);
 							PECCC = Converter.ToString(reader[iN++]);
 							PECSMTP = Converter.ToString(reader[iN++]);
-							// These integer columns are read the same way, so they must hold a
-							// value for the read to reach Ritenuta.
-							PECPort = reader.GetInt32(iN++);
-							PECDirect = reader.GetInt32(iN++);
-							UseRitenuta = reader.GetInt32(iN++);
+							// These integer columns stay NULL after the seeding and the upgrades
+							// until the first save, so NULL reads as 0.
+							PECPort = Converter.ToInt32(reader[iN++]);
+							PECDirect = Converter.ToInt32(reader[iN++]);
+							UseRitenuta = Converter.ToInt32(reader[iN++]);
 							Ritenuta = Converter.ToDouble(reader[iN++]);
 						}
 						else
