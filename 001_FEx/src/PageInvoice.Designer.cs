@@ -680,6 +680,7 @@ namespace FEx
 			// 
 			this.rQuantity.AutoHeight = false;
 			this.rQuantity.Mask.EditMask = "n2";
+			this.rQuantity.Mask.MaskType = DevExpress.XtraEditors.Mask.MaskType.Numeric;
 			this.rQuantity.Mask.UseMaskAsDisplayFormat = true;
 			this.rQuantity.Name = "rQuantity";
 			// 
