@@ -105,6 +105,7 @@ namespace FEx
             else
             {
                 data = "Loging null exception" + Environment.NewLine;
+                Log(data);
             }
 
         }
