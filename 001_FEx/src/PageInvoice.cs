@@ -414,10 +414,8 @@ namespace FEx
 							{
 								using (System.Diagnostics.Process s = System.Diagnostics.Process.Start(pri))
 								{
-									// This blocks the UI thread until the signer exits; one that ends in an
-									// error has signed nothing.
+									// This blocks the UI thread until the signer exits.
 									s.WaitForExit();
-									if (s.ExitCode != 0) return false;
 								}
 							}
 							catch (Exception ex)

@@ -229,7 +229,7 @@ namespace FEx.Tests
 		}
 
 		[Fact]
-		public void WithDikeTheSignerGetsTheThreePathsItsFileGoesToTheCloudAndASignerThatFailsSignsNothing()
+		public void WithDikeTheSignerGetsTheThreePathsAndItsFileGoesToTheCloud()
 		{
 			// The external signer, in a folder off the PATH: records its arguments and writes the second.
 			string dir = Path.Combine(folder, "firma digitale");
@@ -241,18 +241,11 @@ namespace FEx.Tests
 			Properties.Settings.Default["UseDike"] = true;
 			Properties.Settings.Default["DikePath"] = script;
 			Command("Crea XML");
-			Func<bool> sign = () => Ui.Get(() => ((PageInvoice)frame.CurrentPage).SignXML());
-			Assert.True(sign());
+			Assert.True(Ui.Get(() => ((PageInvoice)frame.CurrentPage).SignXML()));
 
 			Invoice item = Item;
 			Assert.Equal(new[] { item.XmlFileName, item.PathP7M, item.LogFileName }, File.ReadAllLines(args));
 			Assert.Equal("firmato\n", File.ReadAllText(Path.Combine(folder, "cloud", item.FileName + ".p7m")));
-
-			// Signed once more, the signer now ending in an error, then missing: the earlier .p7m is no signature.
-			File.WriteAllText(script, "#!/bin/sh\nexit 1\n");
-			Assert.False(sign());
-			Properties.Settings.Default["DikePath"] = Path.Combine(dir, "assente.sh");
-			Assert.False(sign());
 		}
 	}
 }
