@@ -418,7 +418,11 @@ namespace FEx
 									s.WaitForExit();
 								}
 							}
-							catch { }
+							catch (Exception ex)
+							{
+								Program.Log(ex);
+								return false;
+							}
 							if (!string.IsNullOrEmpty(Program.CloudFolder))
 							{
 								// File.Copy without overwrite throws when the target exists, so
@@ -429,6 +433,7 @@ namespace FEx
 								}
 								File.Copy(this.Item.PathP7M, Path.Combine(Program.CloudFolder, this.Item.FileName + ".p7m"));
 							}
+							return true;
 						}
 						catch (Exception ex)
 						{

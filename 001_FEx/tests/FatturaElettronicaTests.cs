@@ -241,7 +241,7 @@ namespace FEx.Tests
 			Properties.Settings.Default["UseDike"] = true;
 			Properties.Settings.Default["DikePath"] = script;
 			Command("Crea XML");
-			Command("Firma");
+			Assert.True(Ui.Get(() => ((PageInvoice)frame.CurrentPage).SignXML()));
 
 			Invoice item = Item;
 			Assert.Equal(new[] { item.XmlFileName, item.PathP7M, item.LogFileName }, File.ReadAllLines(args));
