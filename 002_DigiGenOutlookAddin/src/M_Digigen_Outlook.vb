@@ -52,7 +52,7 @@ Module M_Digigen_Outlook
             If (strFechaSinProcesar = "") Then Exit Sub
             ' Only the first selected item is used. If it is not a MailItem, the cast throws and
             ' the outer handler shows the message.
-            Dim adjuntos As OutlookApi.Attachments = CType(New OutlookApi.Application().ActiveExplorer().CurrentFolder.GetExplorer().Selection(1), OutlookApi.MailItem).Attachments
+            Dim adjuntos As OutlookApi.Attachments = CType(New OutlookApi.Application().ActiveExplorer().Selection(1), OutlookApi.MailItem).Attachments
             If adjuntos.Count = 0 Then
                 MsgBox("El correo no tiene archivos adjuntos", MsgBoxStyle.Information)
                 Exit Sub
@@ -75,14 +75,14 @@ Module M_Digigen_Outlook
         Dim ListadoAdjuntos As Collection = New Collection
         Try
             '************************QuickFix************************
-            Dim item As OutlookApi.MAPIFolder = olApp.ActiveExplorer.CurrentFolder
-            Dim count As Integer = item.GetExplorer.Selection.Count
+            Dim explorador As OutlookApi.Explorer = olApp.ActiveExplorer
+            Dim count As Integer = explorador.Selection.Count
 
             For i = 1 To count
                 Try
                     ' Non-mail items such as meeting requests fail this cast and are skipped
                     ' silently.
-                    Dim oMail As OutlookApi.MailItem = CType(item.GetExplorer.Selection(i), OutlookApi.MailItem)
+                    Dim oMail As OutlookApi.MailItem = CType(explorador.Selection(i), OutlookApi.MailItem)
                     ' A message with no attachments still adds its empty Attachments collection.
                     ListadoAdjuntos.Add(oMail.Attachments)
                 Catch
@@ -107,7 +107,7 @@ Module M_Digigen_Outlook
         Dim olApp = New OutlookApi.Application
         Try
             ' Any selected item counts here, whatever its type.
-            If CType(olApp.ActiveExplorer.CurrentFolder.GetExplorer.Selection.Count, Int32) > 0 Then Return True
+            If CType(olApp.ActiveExplorer.Selection.Count, Int32) > 0 Then Return True
 
         Catch ex As Exception
             ' This path is reached without a readable explorer selection, and it reports whether
@@ -124,12 +124,12 @@ Module M_Digigen_Outlook
         Dim rutaArchivo As String
         Try
             '************************QuickFix************************
-            Dim item As OutlookApi.MAPIFolder = olApp.ActiveExplorer.CurrentFolder
-            Dim count As Integer = item.GetExplorer.Selection.Count
+            Dim explorador As OutlookApi.Explorer = olApp.ActiveExplorer
+            Dim count As Integer = explorador.Selection.Count
 
             For i = 1 To count
                 Try
-                    Dim oMail As OutlookApi.MailItem = CType(item.GetExplorer.Selection(i), OutlookApi.MailItem)
+                    Dim oMail As OutlookApi.MailItem = CType(explorador.Selection(i), OutlookApi.MailItem)
                     Dim tipo As Integer
                     Dim extension As String
                     If GuardarMSG Then
@@ -163,7 +163,7 @@ Module M_Digigen_Outlook
             Return ListadoMensajes
 
         Catch
-            ' This path is reached when the active explorer or its folder cannot be read.
+            ' This path is reached when the active explorer or its selection cannot be read.
             MessageBox.Show("No se ha seleccionado ningún mensaje" & vbCrLf & "Por favor, seleccione un mensaje y vuelva a intentarlo", "No se ha seleccionado mensajees", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return Nothing
         End Try

@@ -67,17 +67,16 @@ namespace NetOffice.OutlookApi
 
         public CommandBars CommandBars => CommandBars.Of(inner);
         /// <summary>The folder shown; Outlook's one explorer shows it.</summary>
-        public MAPIFolder CurrentFolder => new MAPIFolder(this);
+        public MAPIFolder CurrentFolder => new MAPIFolder();
         public Selection Selection => new Selection(inner.Selection);
     }
 
     public class MAPIFolder
     {
-        readonly Explorer explorer;
+        internal MAPIFolder() { }
 
-        internal MAPIFolder(Explorer explorer) { this.explorer = explorer; }
-
-        public Explorer GetExplorer() => explorer;
+        /// <summary>As in Outlook, a new explorer of the folder, not yet shown: nothing is selected in it.</summary>
+        public Explorer GetExplorer() => new Explorer(new Outlook.Explorer());
     }
 
     public class Selection : IEnumerable<object>
