@@ -73,9 +73,8 @@ Public Class FrmSeleMail
                     ' Takes the text after the tab and drops the 9-character prefix. For example,
                     ' "a.pdf" + tab + "[Asunto]:Factura" gives "Factura".
                     Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
-                    ' Attachments come from the first message, in list order, whose subject
-                    ' contains that text.
-                    attachs = _currentMessageList.Where(Function(f) f.Subject.Contains(selectedSubject)).FirstOrDefault.Adjuntos
+                    ' Attachments come from the first message, in list order, with that subject.
+                    attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                 Else
                     attachs = _currentMessageList.FirstOrDefault.Adjuntos
                 End If
@@ -83,9 +82,8 @@ Public Class FrmSeleMail
                 For Each attach As Attachment In attachs
                     'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
                     Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
-                    ' This matches by substring, so every attachment whose name contains the
-                    ' listed name is saved and processed.
-                    If attach.FileName.Contains(selectedName) Then
+                    ' Only the attachment with the listed name is saved and processed.
+                    If attach.FileName = selectedName Then
                         'Localizamos el directorio de temporales del SO
                         Dim tempFilePath As String = Path.Combine(Path.GetTempPath(), Path.GetFileName(attach.FileName))
                         'Guardamos el adjunto
@@ -123,7 +121,7 @@ Public Class FrmSeleMail
 
                     If _currentMessageList.Count > 1 Then
                         Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
-                        attachs = _currentMessageList.Where(Function(f) f.Subject.Contains(selectedSubject)).FirstOrDefault.Adjuntos
+                        attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                     Else
                         attachs = _currentMessageList.FirstOrDefault.Adjuntos
                     End If
@@ -188,7 +186,7 @@ Public Class FrmSeleMail
 
             If _currentMessageList.Count > 1 Then
                 Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
-                attachs = _currentMessageList.Where(Function(f) f.Subject.Contains(selectedSubject)).FirstOrDefault.Adjuntos
+                attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
             Else
                 attachs = _currentMessageList.FirstOrDefault.Adjuntos
             End If
@@ -196,7 +194,7 @@ Public Class FrmSeleMail
             For Each attach As Attachment In attachs
                 'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
                 Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
-                If attach.FileName.Contains(selectedName) Then
+                If attach.FileName = selectedName Then
                     'Localizamos el directorio de temporales del SO
                     Dim tempFilePath As String = Path.Combine(Path.GetTempPath(), Path.GetFileName(attach.FileName))
                     'Guardamos el adjunto

@@ -6,8 +6,8 @@ Imports NetOffice.Tools
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
-''' Drives the add-in as Outlook does: connected to the running Outlook stand-in with three mails
-''' (two with attachments), its ribbon callbacks called and its forms used through their buttons.
+''' Drives the add-in as Outlook does: connected to the running Outlook stand-in with four mails
+''' (three with attachments), its ribbon callbacks called and its forms used through their buttons.
 ''' </summary>
 Public Class AddinTests
     Implements IDisposable
@@ -15,7 +15,7 @@ Public Class AddinTests
     Private ReadOnly _carpeta As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     Private ReadOnly _addin As New Addin
     Private _custom As Array = New Object() {}
-    Private ReadOnly _factura, _presupuesto, _saludo As Outlook.MailItem
+    Private ReadOnly _factura, _presupuesto, _saludo, _respuesta As Outlook.MailItem
 
     Public Sub New()
         Environment.SetEnvironmentVariable("DIGIGEN_DIR", _carpeta)
@@ -25,6 +25,8 @@ Public Class AddinTests
         _factura = Outlook.RunningOutlook.LoadMail(Dato("factura.eml"))
         _presupuesto = Outlook.RunningOutlook.LoadMail(Dato("presupuesto.eml"))
         _saludo = Outlook.RunningOutlook.LoadMail(Dato("saludo.eml"))
+        ' "RE: Factura marzo", with "albaran.pdf" and "copia albaran.pdf".
+        _respuesta = Outlook.RunningOutlook.LoadMail(Dato("respuesta.eml"))
         ' The command bar pictures fail under Mono at startup, each with a message box.
         Dialogos.Cerrando(Sub()
                               Dim conexion As IDTExtensibility2 = _addin
@@ -99,6 +101,17 @@ Public Class AddinTests
     End Sub
 
     <Fact>
+    Public Sub ProcesarConAsuntosYNombresQueSeContienenTomaSoloElAdjuntoElegido()
+        Dim formulario = AbrirAdjuntos(_respuesta, _factura)
+        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("albaran.pdf"), True)
+        Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmdigigen.PerformClick()))
+        Assert.Equal({"albaran.pdf"}, Archivos("Entrada"))
+        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("factura.pdf"), True)
+        Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmdigigen.PerformClick()))
+        Assert.Equal({"albaran.pdf", "factura.pdf"}, Archivos("Entrada"))
+    End Sub
+
+    <Fact>
     Public Sub EnviarGuardaElAdjuntoEnExpedientesSinProcesar()
         Dim formulario = AbrirAdjuntos(_factura)
         Assert.Equal({"factura.pdf"}, formulario.ListBox1.Items.Cast(Of String)())
@@ -109,18 +122,44 @@ Public Class AddinTests
     End Sub
 
     <Fact>
-    Public Sub PreviewAbreElAdjuntoGuardadoConElVisorDeDigiGen()
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
-        Dim formulario = AbrirAdjuntos(_presupuesto)
-        formulario.ListBox1.SetSelected(0, True)
-        Assert.Empty(Dialogos.Cerrando(Sub() formulario.Button1.PerformClick()))
+    Public Sub EnviarTomaElAdjuntoDelCorreoDeSuAsuntoAunqueOtroAsuntoLoContenga()
+        Dim formulario = AbrirAdjuntos(_respuesta, _factura)
+        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("factura.pdf"), True)
+        Dialogos.Cerrando(Sub() formulario.cmenviar.PerformClick())
+        Assert.Equal({"factura.pdf"}, Archivos("SinProcesar"))
+    End Sub
+
+    ''' <summary>The files DigiPreview was started with, once it has written them; the record is then removed.</summary>
+    Private Function ArchivosDelVisor() As String()
         Dim registro = Path.Combine(_carpeta, "DigiPreview.txt")
         Dim espera = Stopwatch.StartNew()
         While Not File.Exists(registro) AndAlso espera.Elapsed.TotalSeconds < 20
             Threading.Thread.Sleep(100)
         End While
-        Assert.Equal({Path.Combine(Path.GetTempPath(), "presupuesto.pdf")}, File.ReadAllLines(registro))
+        Dim archivos = File.ReadAllLines(registro)
+        File.Delete(registro)
+        Return archivos
+    End Function
+
+    <Fact>
+    Public Sub PreviewAbreElAdjuntoGuardadoConElVisorDeDigiGen()
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
+        Dim formulario = AbrirAdjuntos(_presupuesto)
+        formulario.ListBox1.SetSelected(0, True)
+        Assert.Empty(Dialogos.Cerrando(Sub() formulario.Button1.PerformClick()))
+        Assert.Equal({Path.Combine(Path.GetTempPath(), "presupuesto.pdf")}, ArchivosDelVisor())
         Assert.True(formulario.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub PreviewConAsuntosYNombresQueSeContienenAbreSoloElAdjuntoElegido()
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
+        For Each elegido In {"albaran.pdf", "factura.pdf"}
+            Dim formulario = AbrirAdjuntos(_respuesta, _factura)
+            formulario.ListBox1.SetSelected(formulario.ListBox1.FindString(elegido), True)
+            Assert.Empty(Dialogos.Cerrando(Sub() formulario.Button1.PerformClick()))
+            Assert.Equal({Path.Combine(Path.GetTempPath(), elegido)}, ArchivosDelVisor())
+        Next
     End Sub
 
     <Fact>
