@@ -36,7 +36,7 @@ Public Class Addin
         AddHandler OnDisconnection, AddressOf Addin_OnDisconnection
         AddHandler OnBeginShutdown, AddressOf shutDown
     End Sub
-    Private Function shutDown() Handles Me.OnBeginShutdown
+    Private Function shutDown()
 
     End Function
     Friend Property RibbonUI As IRibbonUI
@@ -47,10 +47,10 @@ Public Class Addin
             _ribbonUI = value
         End Set
     End Property
-    Private Sub Addin_OnStartupComplete(ByRef custom As System.Array) Handles Me.OnStartupComplete
+    Private Sub Addin_OnStartupComplete(ByRef custom As System.Array)
         CreateUserInterface()
     End Sub
-    Private Sub Addin_OnDisconnection(ByVal RemoveMode As NetOffice.Tools.ext_DisconnectMode, ByRef custom As System.Array) Handles Me.OnDisconnection
+    Private Sub Addin_OnDisconnection(ByVal RemoveMode As NetOffice.Tools.ext_DisconnectMode, ByRef custom As System.Array)
         RemoveUserInterface()
     End Sub
 
@@ -129,6 +129,7 @@ Public Class Addin
             classesRoot.Close()
             '//HKEY_CLASSES_ROOT\CLSID\{CLSID}\Programmable
             Dim classesRootProgrammableKey As RegistryKey = Registry.ClassesRoot.CreateSubKey("CLSID\{" + type.GUID.ToString().ToUpper() + "}\Programmable")
+            classesRootProgrammableKey.Close()
             classesRoot = Registry.ClassesRoot.OpenSubKey("CLSID\{" + type.GUID.ToString().ToUpper() + "}\InprocServer32", True)
             ' The default value of InprocServer32 points COM at mscoree.dll, which loads the
             ' runtime that then finds the assembly through CodeBase.
@@ -147,10 +148,10 @@ Public Class Addin
             '// set comaddin infos
             Dim key As Object = Nothing
             If (locationAttrib.Value = RegistrySaveLocation.LocalMachine) Then
-                Registry.LocalMachine.CreateSubKey(_addinOfficeRegistryKey + progIdAttrib.Value)
+                Registry.LocalMachine.CreateSubKey(_addinOfficeRegistryKey + progIdAttrib.Value).Close()
                 key = Registry.LocalMachine.OpenSubKey(_addinOfficeRegistryKey + progIdAttrib.Value, True)
             Else
-                Registry.LocalMachine.CreateSubKey(_addinOfficeRegistryKey + progIdAttrib.Value)
+                Registry.CurrentUser.CreateSubKey(_addinOfficeRegistryKey + progIdAttrib.Value).Close()
                 key = Registry.CurrentUser.OpenSubKey(_addinOfficeRegistryKey + progIdAttrib.Value, True)
             End If
             ' The attribute's value of 3 loads the add-in at startup.
@@ -172,7 +173,7 @@ Public Class Addin
 
 
         Catch ex As Exception
-            MsgBox(ex)
+            MsgBox(ex.Message)
             DebugConsole.Default.WriteException(ex)
             RaiseStaticErrorHandlerMethod(type, RegisterErrorMethodKind.Register, ex)
         End Try
@@ -345,6 +346,7 @@ Public Class Addin
             If mensajesSeleccionados.Count = 0 Then
                 MessageBox.Show("No ha seleccionado ningún mensaje. Por favor, seleccione un mensaje",
                                 "No ha seleccionado mensaje", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
             End If
             Dim saveMessageDialog As New SaveMessage
             saveMessageDialog.ShowDialog()
