@@ -240,7 +240,9 @@ Public Class FrmSeleMail
             ' InstallPath is joined without a separator, so the stored value must end in a
             ' backslash. If the key is missing, OpenSubKey returns Nothing, the call throws, and
             ' the catch returns an empty string.
-            digiGenInstallPath = Registry.LocalMachine.OpenSubKey("SOFTWARE\Lorvivex\Digigen\", False).GetValue("InstallPath") + "DigiPreview.exe"
+            Using digigenKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Lorvivex\Digigen\", False)
+                digiGenInstallPath = digigenKey.GetValue("InstallPath") + "DigiPreview.exe"
+            End Using
         Catch ex As Exception
             digiGenInstallPath = String.Empty
         End Try

@@ -141,10 +141,9 @@ Module M_Digigen_Outlook
                         tipo = olTXT
                         extension = ".txt"
                     End If
-                    ' GetTempFileName creates an empty .tmp file, and only its name is reused. For
-                    ' example, tmp4F2.tmp becomes %TEMP%\tmp4F2.msg. The .tmp file itself stays on
-                    ' disk.
-                    rutaArchivo = Path.Combine(Path.GetTempPath, Path.GetFileNameWithoutExtension(Path.GetTempFileName) & extension)
+                    ' GetRandomFileName makes up a name and creates no file. For example,
+                    ' k2x0v1qa.3nf becomes %TEMP%\k2x0v1qa.msg.
+                    rutaArchivo = Path.Combine(Path.GetTempPath, Path.GetFileNameWithoutExtension(Path.GetRandomFileName) & extension)
                     oMail.SaveAs(rutaArchivo, tipo)
                     ' The returned collection holds the paths of the saved files.
                     ListadoMensajes.Add(rutaArchivo)
