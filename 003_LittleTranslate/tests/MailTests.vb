@@ -1,5 +1,8 @@
 Imports System.Net
+Imports System.Net.Security
+Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Xml.Linq
 Imports TKMP.Net
 
@@ -99,6 +102,38 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub SslReceiveRefusesACertificateThatIsNotTrusted()
+        If Ui.RanInItsOwnProcess(AddressOf SslReceiveRefusesACertificateThatIsNotTrusted) Then Return
+        ' A self-signed certificate, which no authority of this machine vouches for.
+        Dim pfx = Path.GetFullPath("self-signed.pfx")
+        Using openssl = Process.Start(New ProcessStartInfo("sh", "-c 'openssl req -x509 -newkey rsa:2048 -nodes -subj /CN=127.0.0.1 -days 1 -keyout key.pem -out cert.pem && " &
+                                      "openssl pkcs12 -export -in cert.pem -inkey key.pem -passout pass: -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1 -out self-signed.pfx'") With {
+                                      .UseShellExecute = False, .RedirectStandardError = True})
+            openssl.StandardError.ReadToEnd()
+            openssl.WaitForExit()
+        End Using
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim handshake = "no connection"
+        Dim server As New Threading.Thread(Sub()
+                                               Using connection = listener.AcceptTcpClient(), tls As New SslStream(connection.GetStream())
+                                                   Try
+                                                       tls.AuthenticateAsServer(New X509Certificate2(pfx, ""))
+                                                       handshake = "accepted"
+                                                   Catch ex As Exception
+                                                       handshake = "refused"
+                                                   End Try
+                                               End Using
+                                           End Sub)
+        server.Start()
+        Ui.Start(ServerSettings(extra:="<SslReceiveUse>true</SslReceiveUse>", receivePort:=CType(listener.LocalEndpoint, IPEndPoint).Port))
+        Ui.Click(Ui.WaitForm(Of Form1)().btn受信)
+        Assert.Equal("サーバ接続失敗", Ui.Answer())
+        server.Join()
+        Assert.Equal("refused", handshake)
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesTheMailOnTheServer()
         If Ui.RanInItsOwnProcess(AddressOf DeleteRemovesTheMailOnTheServer) Then Return
         Mailbox(empty:=True)
@@ -176,9 +211,10 @@ Public Class MailTests
     End Sub
 
     ''' <summary>A settings file pointing at the test servers, past the trial check's first start.</summary>
-    Private Shared Function ServerSettings(Optional sendHost As String = "127.0.0.1", Optional extra As String = "") As String
+    Private Shared Function ServerSettings(Optional sendHost As String = "127.0.0.1", Optional extra As String = "",
+                                           Optional receiveHost As String = "127.0.0.1", Optional receivePort As Integer = Pop3Port) As String
         Return "<Settings><SendHost>" & sendHost & "</SendHost><SendPort>" & SmtpPort & "</SendPort>" &
-               "<ReceiveHost>127.0.0.1</ReceiveHost><ReceivePort>" & Pop3Port & "</ReceivePort>" &
+               "<ReceiveHost>" & receiveHost & "</ReceiveHost><ReceivePort>" & receivePort & "</ReceivePort>" &
                "<SendSrvCredAccount>test</SendSrvCredAccount><SendSrvCredPassword>" & EncryptString("secret", "study") &
                "</SendSrvCredPassword><VersionUp>移行完了_スパムメールチェック対応</VersionUp>" & extra & "</Settings>"
     End Function

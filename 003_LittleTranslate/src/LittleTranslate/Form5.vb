@@ -196,7 +196,7 @@ Public Class Form5
     End Sub
 
     Private Sub pop_CertificateValidation(sender As Object, e As CertificateValidationArgs)
-        e.Cancel = False
+        e.Cancel = e.PolicyErrors <> System.Net.Security.SslPolicyErrors.None
     End Sub
 
     Private Sub DisplayReceivedMails()
