@@ -102,6 +102,28 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub AnUnknownReceiveHostGivesTheReceiveErrorAndStopsTheProgress()
+        If Ui.RanInItsOwnProcess(AddressOf AnUnknownReceiveHostGivesTheReceiveErrorAndStopsTheProgress) Then Return
+        Dim received = History("ReceivedMails", ":Mon, 1 Dec 2025 10" & ChrW(0) & "00 +0900:tanaka@other.example:件名")
+        Ui.Start(ServerSettings(extra:=received, receiveHost:="pop.mail.invalid"))
+        Dim main = Ui.WaitForm(Of Form1)()
+        Ui.Click(main.btn受信)
+        Dim inbox = Ui.WaitForm(Of Form5)()
+        ' Picking a mail of the kept list connects for its body.
+        Ui.OnUi(inbox, Sub() inbox.lv受信メール一覧.Items(0).Selected = True)
+        Ui.Click(inbox.btn選択)
+        Assert.Equal("メール受信中にエラーが発生しました。", Ui.Answer())
+        Settle(inbox)
+        Ui.Click(inbox.btn最新化)
+        Assert.Equal("メール受信中にエラーが発生しました。", Ui.Answer())
+        Ui.Answer()
+        Settle(inbox)
+        Dim progressShown = -1
+        Ui.OnUi(inbox, Sub() progressShown = Application.OpenForms.OfType(Of Form6)().Count())
+        Assert.Equal(0, progressShown)
+    End Sub
+
+    <Fact>
     Public Sub SslReceiveRefusesACertificateThatIsNotTrusted()
         If Ui.RanInItsOwnProcess(AddressOf SslReceiveRefusesACertificateThatIsNotTrusted) Then Return
         ' A self-signed certificate, which no authority of this machine vouches for.

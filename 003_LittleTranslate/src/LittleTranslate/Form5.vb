@@ -52,12 +52,12 @@ Public Class Form5
             Exit Sub
         End Try
 
-        Dim hostent = Dns.GetHostEntry(sendHost)
-        Dim ipaddr = hostent.AddressList(0)
-
-        Dim pop As BasicPopLogon = New BasicPopLogon(account, passwd)
         Dim client As PopClient = Nothing
         Try
+            Dim hostent = Dns.GetHostEntry(sendHost)
+            Dim ipaddr = hostent.AddressList(0)
+
+            Dim pop As BasicPopLogon = New BasicPopLogon(account, passwd)
             If Not popSaved Is Nothing Then popSaved.Close() : popSaved = Nothing
             client = New PopClient(pop, ipaddr, port)
             If (Settings.Instance.SslReceiveUse) Then
@@ -148,11 +148,11 @@ Public Class Form5
         ProgressStop = True
         LittleTranslate.ProgressBar.Main("　　メール受信しています...")
 
-        Dim hostent = Dns.GetHostEntry(sendHost)
-        Dim ipaddr = hostent.AddressList(0)
-
-        Dim pop As BasicPopLogon = New BasicPopLogon(account, passwd)
         Try
+            Dim hostent = Dns.GetHostEntry(sendHost)
+            Dim ipaddr = hostent.AddressList(0)
+
+            Dim pop As BasicPopLogon = New BasicPopLogon(account, passwd)
             If Not popSaved Is Nothing Then popSaved.Close()
             popSaved = New PopClient(pop, ipaddr, port)
             If (Settings.Instance.SslReceiveUse) Then
@@ -187,7 +187,7 @@ Public Class Form5
 
         Catch ex As Exception
             ProgressStop = False
-            popSaved.Close() : popSaved = Nothing
+            If popSaved IsNot Nothing Then popSaved.Close() : popSaved = Nothing
             MsgBox("メール受信中にエラーが発生しました。", 0, "受信中の異常発生")
             MsgBox(ex.Message, 0, "受信中の異常発生")
             Return
