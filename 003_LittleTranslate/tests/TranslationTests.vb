@@ -142,6 +142,25 @@ Public Class TranslationTests
     End Sub
 
     <Fact>
+    Public Sub AFailedSelectionTranslationShowsItsError()
+        If Ui.RanInItsOwnProcess(AddressOf AFailedSelectionTranslationShowsItsError) Then Return
+        ' A port where no service listens, as when the network is down.
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Ui.Start("<Settings><DeepLServerUrl>http://127.0.0.1:" & port & "</DeepLServerUrl></Settings>")
+        Dim main = Ui.WaitForm(Of Form1)()
+        Ui.OnUi(main, Sub()
+                          main.cbLang.SelectedIndex = INDX_LANG_EN_TO_JP
+                          main.txOrgn.Text = "Good morning."
+                          main.txOrgn.SelectAll()
+                      End Sub)
+        ContextClick(main.txOrgn, main.tsmi選択範囲の翻訳_本文)
+        Assert.StartsWith("翻訳エラー[Translation Error]", Ui.Answer())
+    End Sub
+
+    <Fact>
     Public Sub OutlookMailIsReadAndTranslatedByEditItem()
         If Ui.RanInItsOwnProcess(AddressOf OutlookMailIsReadAndTranslatedByEditItem) Then Return
         Dim eml = Path.Combine(Path.GetTempPath(), "translate.eml")

@@ -37,7 +37,7 @@ Public Class EditItemContext
         End Try
     End Sub
     Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
-        ' 0 means success. Any exception leaves 1, and then the caller shows nothing.
+        ' 0 means success. Any exception is passed on to the caller, which shows its message.
         SndTRansU = 1
         Dim v As New HTTP_TRANSE_LANG_FRTO
         Try
@@ -81,6 +81,7 @@ Public Class EditItemContext
             SndTRansU = 0
         Catch ex As Exception
             SndTRansU = 1
+            Throw
         End Try
     End Function
 
