@@ -1,3 +1,6 @@
+Imports System.Net
+Imports System.Net.Sockets
+
 ''' <summary>The settings screen (Form3Front) opened with Form1's 設定 button.</summary>
 Public Class SettingsScreenTests
 
@@ -65,6 +68,33 @@ Public Class SettingsScreenTests
         Ui.Later(screen, Sub() screen.用語集ファイル登録(csv))
         Assert.Contains("省略しないでください", Ui.Answer())
         Assert.Equal(0, 日英HashTbl.Count)
+        Assert.Equal(0, 用語集ID管理HashTbl.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AGlossaryTheServiceRefusesIsReportedAndNoIdIsKept()
+        If Ui.RanInItsOwnProcess(AddressOf AGlossaryTheServiceRefusesIsReportedAndNoIdIsKept) Then Return
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
+        probe.Stop()
+        ' The service answers as DeepL does to a key it does not accept.
+        Dim service As New HttpListener
+        service.Prefixes.Add(url)
+        service.Start()
+        service.BeginGetContext(Sub(request)
+                                    Dim answer = service.EndGetContext(request).Response
+                                    Dim body = Text.Encoding.UTF8.GetBytes("{""message"":""Authorization failure""}")
+                                    answer.StatusCode = 403
+                                    answer.OutputStream.Write(body, 0, body.Length)
+                                    answer.Close()
+                                End Sub, Nothing)
+        Ui.Start("<Settings><DeepLServerUrl>" & url.TrimEnd("/"c) & "</DeepLServerUrl></Settings>")
+        Dim screen = OpenSettings(Ui.WaitForm(Of Form1)())
+        Dim csv = Path.Combine(Path.GetTempPath(), "glossary.csv")
+        File.WriteAllText(csv, "ja,en,猫,cat" & vbLf)
+        Ui.Later(screen, Sub() screen.用語集ファイル登録(csv))
+        Assert.Contains("用語集登録API呼び出し", Ui.Answer())
         Assert.Equal(0, 用語集ID管理HashTbl.Count)
     End Sub
 End Class

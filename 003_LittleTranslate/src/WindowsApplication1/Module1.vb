@@ -152,6 +152,7 @@ Partial Module Module1
 
 
                             Using httpResponseMessage As HttpResponseMessage = httpResponse.Result
+                                httpResponseMessage.EnsureSuccessStatusCode()
                                 Using task As Task(Of String) = httpResponseMessage.Content.ReadAsStringAsync()
                                     task.Wait()
                                     ' 用語集登録結果を出力します
