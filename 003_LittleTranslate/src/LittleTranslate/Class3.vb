@@ -15,8 +15,8 @@ Public Class Class3
     Private reg改行つき文字列 As Regex
     Private reg先頭に改行あり文字列 As Regex
 
-    Public Sub New()
-        メール引用文字列 = IIf(Form1.txメール引用文字列.Text <> "", Form1.txメール引用文字列.Text, ">").ToString
+    Public Sub New(form As Form1)
+        メール引用文字列 = IIf(form.txメール引用文字列.Text <> "", form.txメール引用文字列.Text, ">").ToString
         reg引用符号 = New Regex("^" + メール引用文字列 + " ")
         reg先頭に改行あり文字列 = New System.Text.RegularExpressions.Regex("^\r\n(.*)", System.Text.RegularExpressions.RegexOptions.Singleline)
     End Sub

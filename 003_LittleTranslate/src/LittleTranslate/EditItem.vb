@@ -195,11 +195,11 @@ Public Class EditItem
             TransStatementSeparator = stmtSeparator(Lang)
             ' Each sentence of a quoted line gets its own line, so every piece sent below is one
             ' sentence.
-            Dim str2 As String = 引用行の複数文分解(str, TransStatementSeparator)
+            Dim str2 As String = 引用行の複数文分解(str, TransStatementSeparator, form)
             Dim strArr As String() = str2.Split(stmtSeparator(Lang))
             ' One Class3 serves the whole body because it carries the quote state from one piece
             ' to the next.
-            Dim ExClass As LittleTranslate.Class3 = New LittleTranslate.Class3
+            Dim ExClass As LittleTranslate.Class3 = New LittleTranslate.Class3(form)
             Dim ExString1 As String
             Dim ExString2 As String
             Dim regHeadNewLine As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("^(\r\n)+$")
@@ -620,10 +620,10 @@ continue1:
     '１行に複数の文章が含まれた行のみ１行づつ分解し文の末尾に改行を追加する。
     '引数１：本文
     '引数２：文の末尾文字列
-    Private Shared Function 引用行の複数文分解(s本文 As String, s文末文字 As String) As String
+    Private Shared Function 引用行の複数文分解(s本文 As String, s文末文字 As String, form As Form1) As String
         Dim cnv結果 As String = ""
         ' The quote mark is the form's setting, or ">" when that box is empty.
-        Dim s引用文字列 As String = IIf(Form1.txメール引用文字列.Text <> "", Form1.txメール引用文字列.Text, ">").ToString
+        Dim s引用文字列 As String = IIf(form.txメール引用文字列.Text <> "", form.txメール引用文字列.Text, ">").ToString
         Dim sr As IO.StringReader = New IO.StringReader(s本文)
         ' Only the first two characters are compared, so only a one-character quote mark followed
         ' by a space is recognised. Every output line ends with CRLF.
