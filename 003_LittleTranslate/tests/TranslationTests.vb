@@ -161,6 +161,20 @@ Public Class TranslationTests
     End Sub
 
     <Fact>
+    Public Sub AQuoteMarkWithARegexCharacterMarksOnlyTheQuotedLines()
+        If Ui.RanInItsOwnProcess(AddressOf AQuoteMarkWithARegexCharacterMarksOnlyTheQuotedLines) Then Return
+        Ui.Start()
+        Dim main = Ui.WaitForm(Of Form1)()
+        Dim marked = ""
+        Ui.OnUi(main, Sub()
+                          main.txメール引用文字列.Text = "|"
+                          Dim body = "Hi" & vbCrLf & "| ok" & vbCrLf & "Bye"
+                          marked = New Class3(main).exec本文引用解析変換(body)
+                      End Sub)
+        Assert.Equal("Hi" & vbCrLf & "(○○○)" & vbCrLf & "ok" & vbCrLf & "(●●●)" & vbCrLf & "Bye", marked)
+    End Sub
+
+    <Fact>
     Public Sub OutlookMailIsReadAndTranslatedByEditItem()
         If Ui.RanInItsOwnProcess(AddressOf OutlookMailIsReadAndTranslatedByEditItem) Then Return
         Dim eml = Path.Combine(Path.GetTempPath(), "translate.eml")

@@ -17,7 +17,7 @@ Public Class Class3
 
     Public Sub New(form As Form1)
         メール引用文字列 = IIf(form.txメール引用文字列.Text <> "", form.txメール引用文字列.Text, ">").ToString
-        reg引用符号 = New Regex("^" + メール引用文字列 + " ")
+        reg引用符号 = New Regex("^" + Regex.Escape(メール引用文字列) + " ")
         reg先頭に改行あり文字列 = New System.Text.RegularExpressions.Regex("^\r\n(.*)", System.Text.RegularExpressions.RegexOptions.Singleline)
     End Sub
 
