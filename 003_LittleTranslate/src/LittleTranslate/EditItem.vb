@@ -154,7 +154,7 @@ Public Class EditItem
     ''' </summary>
     Private Shared Sub SetDeliveryTime(objItem As Outlook._MailItem, ByVal form As Form1)
         '日付があれば設定
-        If (objItem.SentOn.ToString("yyyy/MM/dd") <> "4501/01/01") Then
+        If (objItem.SentOn.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) <> "4501/01/01") Then
             SetTextTxDeliveryTime(objItem.SentOn.ToString("yyyy/MM/dd HH:mm:ss"), form)
         End If
     End Sub
