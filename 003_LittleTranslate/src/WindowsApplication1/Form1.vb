@@ -635,19 +635,18 @@ Public Class Form1
         Dim ctrl As Control = CType(CType(sender, ToolStripMenuItem).Owner, ContextMenuStrip).SourceControl
         Select Case ctrl.Name
             Case "txOrgnSubj"
-                ' These warnings do not exit, so the second Select still runs with an empty
-                ' SelectedText.
+                ' Each warning ends here, so nothing is translated without a selection.
                 If txOrgnSubj.SelectionLength = 0 Then MsgBox("翻訳を試したい箇所を選択してください。" & vbNewLine &
-                                                           "Please select sentences to translate.", vbOKOnly, "注意")
+                                                           "Please select sentences to translate.", vbOKOnly, "注意") : Exit Sub
             Case "txSubject"
                 If txSubject.SelectionLength = 0 Then MsgBox("翻訳を試したい箇所を選択してください。" & vbNewLine &
-                                                          "Please select sentences to translate.", vbOKOnly, "注意")
+                                                          "Please select sentences to translate.", vbOKOnly, "注意") : Exit Sub
             Case "txOrgn"
                 If txOrgn.SelectionLength = 0 Then MsgBox("翻訳を試したい箇所を選択してください。" & vbNewLine &
-                                                       "Please select sentences to translate.", vbOKOnly, "注意")
+                                                       "Please select sentences to translate.", vbOKOnly, "注意") : Exit Sub
             Case "txBody"
                 If txBody.SelectionLength = 0 Then MsgBox("翻訳を試したい箇所を選択してください。" & vbNewLine &
-                                                       "Please select sentences to translate.", vbOKOnly, "注意")
+                                                       "Please select sentences to translate.", vbOKOnly, "注意") : Exit Sub
         End Select
 
         Select Case ctrl.Name
