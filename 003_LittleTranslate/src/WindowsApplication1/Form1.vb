@@ -317,12 +317,13 @@ Public Class Form1
         formSettings = Settings.Instance
         If formSettings.SendedMails Is Nothing Then formSettings.SendedMails = New StringCollection()
         Dim s件名 As String
-        ' Chr(58) is ":". Nothing as the replacement deletes every occurrence.
+        ' Chr(58) is ":". Nothing is the Char Chr(0) here, so each colon is kept as Chr(0), which
+        ' Form4 turns back into ":".
         If IsNothing(件名) Then s件名 = "" Else s件名 = 件名.Replace(Chr(58), Nothing)
         Dim s本文 As String
         If IsNothing(本文) Then s本文 = "" Else s本文 = 本文.Replace(Chr(58), Nothing)
         ' One history record is six colon-joined fields: time (yyyyMMddHHmmss), sender, To, CC,
-        ' subject, body. Colons are removed from subject and body above so they cannot add fields.
+        ' subject, body. Colons in subject and body are replaced above so they cannot add fields.
         ' The address fields are stored as built.
         Dim buf = 送信日時 & ":" & 送信者 & ":" & 宛先 & ":" & ＣＣ & ":" & s件名 & ":" & s本文
         Dim encBuf = EncryptString(buf, "study")
