@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Net.Sockets
 
 ''' <summary>The settings screen (Form3Front) opened with Form1's 設定 button.</summary>
 Public Class SettingsScreenTests
@@ -74,10 +73,7 @@ Public Class SettingsScreenTests
     <Fact>
     Public Sub AGlossaryTheServiceRefusesIsReportedAndNoIdIsKept()
         If Ui.RanInItsOwnProcess(AddressOf AGlossaryTheServiceRefusesIsReportedAndNoIdIsKept) Then Return
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/"
-        probe.Stop()
+        Dim url = "http://127.0.0.1:" & Ui.FreePort() & "/"
         ' The service answers as DeepL does to a key it does not accept.
         Dim service As New HttpListener
         service.Prefixes.Add(url)

@@ -1,6 +1,4 @@
 Imports System.Diagnostics
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports Microsoft.Office.Interop.Outlook
 
@@ -17,10 +15,7 @@ Public Class TranslationTests
         Public ReadOnly Url As String
 
         Public Sub New()
-            Dim probe As New TcpListener(IPAddress.Loopback, 0)
-            probe.Start()
-            Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-            probe.Stop()
+            Dim port = Ui.FreePort()
             Url = "http://127.0.0.1:" & port
             Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DeepLServer.exe")
             server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & port) With {
@@ -145,10 +140,7 @@ Public Class TranslationTests
     Public Sub AFailedSelectionTranslationShowsItsError()
         If Ui.RanInItsOwnProcess(AddressOf AFailedSelectionTranslationShowsItsError) Then Return
         ' A port where no service listens, as when the network is down.
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
+        Dim port = Ui.FreePort()
         Ui.Start("<Settings><DeepLServerUrl>http://127.0.0.1:" & port & "</DeepLServerUrl></Settings>")
         Dim main = Ui.WaitForm(Of Form1)()
         Ui.OnUi(main, Sub()

@@ -160,6 +160,14 @@ Public Module Ui
         Throw New TimeoutException(b.Name & " took no click")
     End Sub
 
+    ''' <summary>A port of 127.0.0.1 where nothing listens now.</summary>
+    Public Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
+
     ''' <summary>Presses the given button of the next message box and returns its text.</summary>
     Public Function Answer(Optional result As DialogResult = DialogResult.OK) As String
         Dim box = WaitForm(Function(f) f.GetType().Name = "MessageBoxForm", "message box")
