@@ -67,9 +67,9 @@ namespace FEx
             }
         }
 
-        public static void Log(string ex)
+        public static void Log(string message)
         {
-            string data = string.Format("{1} *******************************************{0}{2}{0}**************************************{0}", Environment.NewLine, DateTime.Now, ex);
+            string data = string.Format("{1} *******************************************{0}{2}{0}**************************************{0}", Environment.NewLine, DateTime.Now, message);
             // Logging errors are swallowed so that writing the log can never throw into the
             // caller.
             try
