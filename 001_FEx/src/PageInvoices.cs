@@ -33,7 +33,7 @@ namespace FEx
         {
             this.InitializeComponent();
             // This must follow InitializeComponent, which creates repClient.
-            this.repClient.DataSource = (object)Contact.Contacts;
+            this.repClient.DataSource = Contact.Contacts;
         }
 
         /// <summary>
@@ -47,7 +47,7 @@ namespace FEx
         {
             // Null when the grid's source is not a DataTable.
             get => this.gridControl1.DataSource as DataTable;
-            set => this.gridControl1.DataSource = (object)value;
+            set => this.gridControl1.DataSource = value;
         }
 
         private void gridView1_CustomColumnDisplayText(
@@ -61,7 +61,7 @@ namespace FEx
                 if (dateTime == DateTime.MinValue)
                     e.DisplayText = "";
                 else
-                    e.DisplayText = string.Format("{0:dd/MM/yyyy}", (object)dateTime);
+                    e.DisplayText = string.Format("{0:dd/MM/yyyy}", dateTime);
             }
             if (e.Column == this.colDataInvio)
             {
@@ -70,7 +70,7 @@ namespace FEx
                 if (dateTime == DateTime.MinValue)
                     e.DisplayText = "";
                 else
-                    e.DisplayText = string.Format("{0:dd/MM/yyyy HH:mm}", (object)dateTime);
+                    e.DisplayText = string.Format("{0:dd/MM/yyyy HH:mm}", dateTime);
             }
             if (e.Column == this.colDocData)
             {
@@ -78,7 +78,7 @@ namespace FEx
                 if (dateTime == DateTime.MinValue)
                     e.DisplayText = "";
                 else
-                    e.DisplayText = string.Format("{0:dd/MM/yyyy}", (object)dateTime);
+                    e.DisplayText = string.Format("{0:dd/MM/yyyy}", dateTime);
             }
             if (e.Column != this.colContact)
                 return;
@@ -88,7 +88,7 @@ namespace FEx
                 return;
             // The office goes after " - " only when present, giving "Name - Office" or just
             // "Name".
-            e.DisplayText = string.Format("{0}{1}{2}", (object)contact.Denominazione, string.IsNullOrEmpty(contact.Ufficio) ? (object)"" : (object)" - ", (object)contact.Ufficio);
+            e.DisplayText = string.Format("{0}{1}{2}", contact.Denominazione, string.IsNullOrEmpty(contact.Ufficio) ? "" : " - ", contact.Ufficio);
         }
 
         private void gridView1_RowClick(object sender, RowClickEventArgs e)
