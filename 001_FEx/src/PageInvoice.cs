@@ -292,10 +292,10 @@ namespace FEx
 			// prompt.
 			if (e.Button.Index == 1)
 			{
-				var X = sender as DevExpress.XtraEditors.GridLookUpEdit;
-				if (X != null)
+				var edit = sender as DevExpress.XtraEditors.GridLookUpEdit;
+				if (edit != null)
 				{
-					X.EditValue = null;
+					edit.EditValue = null;
 				}
 			}
 		}
@@ -304,10 +304,10 @@ namespace FEx
 		{
 			if (e.Button.Index == 1)
 			{
-				var X = sender as DevExpress.XtraEditors.GridLookUpEdit;
-				if (X != null)
+				var edit = sender as DevExpress.XtraEditors.GridLookUpEdit;
+				if (edit != null)
 				{
-					X.EditValue = null;
+					edit.EditValue = null;
 				}
 			}
 		}
@@ -316,10 +316,10 @@ namespace FEx
 		{
 			if (e.Button.Index == 1)
 			{
-				var X = sender as DevExpress.XtraEditors.GridLookUpEdit;
-				if (X != null)
+				var edit = sender as DevExpress.XtraEditors.GridLookUpEdit;
+				if (edit != null)
 				{
-					X.EditValue = null;
+					edit.EditValue = null;
 				}
 			}
 		}
