@@ -257,8 +257,7 @@ namespace FEx
 			Contact c = Contact.FromId(Converter.ToInt64(this.glCliente.EditValue));
 			if (c != null)
 			{
-				var s = string.Format("{0}\r\n{1}\r\nCodice ufficio:{2}", c.Denominazione, c.Ufficio, c.CodiceUnico);
-				this.labelContact.Text = s;
+				this.labelContact.Text = string.Format("{0}\r\n{1}\r\nCodice ufficio:{2}", c.Denominazione, c.Ufficio, c.CodiceUnico);
 			}
 			else
 			{
