@@ -699,14 +699,13 @@ namespace FEx
 		/// </summary>
 		private void fe_datadoc_EditValueChanged(object sender, EventArgs e)
 		{
-			DateTime r = Converter.ToDateTime(this.fe_datadoc.EditValue);
-			if (r > DateTime.MinValue)
+			DateTime documentDate = Converter.ToDateTime(this.fe_datadoc.EditValue);
+			if (documentDate > DateTime.MinValue)
 			{
-				DateTime s = Converter.ToDateTime(this.fe_scadenza.EditValue);
-				if (s == DateTime.MinValue)
+				DateTime dueDate = Converter.ToDateTime(this.fe_scadenza.EditValue);
+				if (dueDate == DateTime.MinValue)
 				{
-					s = r.AddDays(30);
-					this.fe_scadenza.EditValue = s;
+					this.fe_scadenza.EditValue = documentDate.AddDays(30);
 				}
 			}
 		}
