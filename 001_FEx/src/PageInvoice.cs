@@ -672,15 +672,15 @@ namespace FEx
 							focusRow++;
 						}
 					}
-					var R1 = this.Item.Lines.NewRow();
-					R1.BeginEdit();
+					var line = this.Item.Lines.NewRow();
+					line.BeginEdit();
 					// These are the same defaults InitNewRow gives (discount 0, company VAT), but
 					// set by column position. Reordering the Lines columns changes which fields
 					// receive them.
-					R1[6] = 0;
-					R1[7] = CompanyData.Company.IVA;
-					R1.EndEdit();
-					this.Item.Lines.Rows.InsertAt(R1, focusRow);
+					line[6] = 0;
+					line[7] = CompanyData.Company.IVA;
+					line.EndEdit();
+					this.Item.Lines.Rows.InsertAt(line, focusRow);
 					this.Modified = true;
 				}
 			}
