@@ -507,7 +507,7 @@ namespace FEx
 				try
 				{
 					System.Windows.Forms.Application.UseWaitCursor = true;
-					System.Threading.Thread TP = new System.Threading.Thread(() =>
+					System.Threading.Thread thread = new System.Threading.Thread(() =>
 					{
 						try
 						{
@@ -530,8 +530,8 @@ namespace FEx
 							}));
 						}
 					});
-					TP.Name = "PageInvoice.SendInvoice";
-					TP.Start();
+					thread.Name = "PageInvoice.SendInvoice";
+					thread.Start();
 				}
 				catch (Exception ex)
 				{
@@ -578,7 +578,7 @@ namespace FEx
 					// Outlook runs on a worker thread so the page stays responsive. The finally
 					// block clears the wait cursor through Invoke on the control's thread, even if
 					// Outlook fails.
-					System.Threading.Thread TP = new System.Threading.Thread(() => {
+					System.Threading.Thread thread = new System.Threading.Thread(() => {
 						try
 						{
 							Microsoft.Office.Interop.Outlook.Application oApp = new Microsoft.Office.Interop.Outlook.Application();
@@ -629,8 +629,8 @@ namespace FEx
 							}));
 						}
 					});
-					TP.Name = "PageInvoice.SendInvoice";
-					TP.Start();
+					thread.Name = "PageInvoice.SendInvoice";
+					thread.Start();
 				}
 				catch (Exception ex)
 				{
