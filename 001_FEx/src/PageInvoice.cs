@@ -411,10 +411,10 @@ namespace FEx
 							pri.WorkingDirectory = Path.GetDirectoryName(Properties.Settings.Default.DikePath);
 							try
 							{
-								using (System.Diagnostics.Process s = System.Diagnostics.Process.Start(pri))
+								using (System.Diagnostics.Process process = System.Diagnostics.Process.Start(pri))
 								{
 									// This blocks the UI thread until the signer exits.
-									s.WaitForExit();
+									process.WaitForExit();
 								}
 							}
 							catch (Exception ex)
