@@ -402,16 +402,16 @@ namespace FEx
 							// The external signer gets three arguments, each quoted so paths with
 							// spaces stay whole: XML input, P7M output and log file.
 							string args = string.Format("\"{0}\" \"{1}\" \"{2}\"", this.Item.XmlFileName, this.Item.PathP7M, this.Item.LogFileName);
-							System.Diagnostics.ProcessStartInfo pri = new System.Diagnostics.ProcessStartInfo();
-							pri.CreateNoWindow = false;
-							pri.UseShellExecute = false;
-							pri.FileName = Properties.Settings.Default.DikePath;
-							pri.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal;
-							pri.Arguments = args;
-							pri.WorkingDirectory = Path.GetDirectoryName(Properties.Settings.Default.DikePath);
+							System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo();
+							startInfo.CreateNoWindow = false;
+							startInfo.UseShellExecute = false;
+							startInfo.FileName = Properties.Settings.Default.DikePath;
+							startInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal;
+							startInfo.Arguments = args;
+							startInfo.WorkingDirectory = Path.GetDirectoryName(Properties.Settings.Default.DikePath);
 							try
 							{
-								using (System.Diagnostics.Process process = System.Diagnostics.Process.Start(pri))
+								using (System.Diagnostics.Process process = System.Diagnostics.Process.Start(startInfo))
 								{
 									// This blocks the UI thread until the signer exits.
 									process.WaitForExit();
