@@ -583,8 +583,7 @@ namespace FEx
 						{
 							Microsoft.Office.Interop.Outlook.Application oApp = new Microsoft.Office.Interop.Outlook.Application();
 							Microsoft.Office.Interop.Outlook.Account accountToSendFrom = null;
-							String email = null;
-							email = CompanyData.Company.AccountOutlook;
+							String email = CompanyData.Company.AccountOutlook;
 							// The sending account is matched by DisplayName. With no setting or no
 							// match, Outlook's default account is used.
 							if (!String.IsNullOrEmpty(email))
