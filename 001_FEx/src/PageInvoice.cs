@@ -95,7 +95,7 @@ namespace FEx
 				{
 					this.Item = Invoice.FromId(fromId);
 					this.FillFields();
-					this.fe_tipodocumento.EditValue = ("TD04");
+					this.fe_tipodocumento.EditValue = "TD04";
 					this.fe_datadoc.EditValue = DateTime.Now.Date;
 					this.fe_scadenza.EditValue = DateTime.Now.Date.AddDays(30);
 					this.fe_numerofattura.EditValue = "";
