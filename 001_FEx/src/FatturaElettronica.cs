@@ -245,14 +245,14 @@ namespace FEx
 				total += rate.Value + imposta;
 				tax += imposta;
 				string natura = rate.Key == 0 ? Natura : null;
-				DataRow[] description = string.IsNullOrEmpty(natura) ? new DataRow[0] : DataTables.Tables.dtFENT.Select("code='" + natura.Replace("'", "''") + "'");
+				DataRow[] naturaRows = string.IsNullOrEmpty(natura) ? new DataRow[0] : DataTables.Tables.dtFENT.Select("code='" + natura.Replace("'", "''") + "'");
 				summaries.Add(new XElement("DatiRiepilogo",
 					new XElement("AliquotaIVA", Amount(rate.Key)),
 					Opt("Natura", natura),
 					new XElement("ImponibileImporto", Amount(rate.Value)),
 					new XElement("Imposta", Amount(imposta)),
 					new XElement("EsigibilitaIVA", split ? "S" : "I"),
-					description.Length == 0 ? null : new XElement("RiferimentoNormativo", description[0]["description"])));
+					naturaRows.Length == 0 ? null : new XElement("RiferimentoNormativo", naturaRows[0]["description"])));
 			}
 
 			double importoRitenuta = ritenuta ? Math.Round(linesTotal * AliquotaRitenuta / 100, 2, MidpointRounding.AwayFromZero) : 0;
