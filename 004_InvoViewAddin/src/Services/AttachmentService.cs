@@ -68,8 +68,8 @@ namespace InvoViewAddin.Services
         /// </summary>
         private static bool IsXmlAttachment(AttachmentInfo info)
         {
-            var extension = info.FileName?.ToLowerInvariant() ?? "";
-            if (extension.EndsWith(".xml"))
+            var fileName = info.FileName?.ToLowerInvariant() ?? "";
+            if (fileName.EndsWith(".xml"))
                 return true;
 
             var contentType = info.ContentType?.ToLowerInvariant() ?? "";
