@@ -218,15 +218,15 @@ namespace InvoViewAddin
                         {
                             // Outlook collections are 1-based, so index 1 is the first selected
                             // item. When several mails are selected, only that first one is used.
-                            var selection = explorer.Selection[1];
-                            if (selection is Outlook.MailItem mail)
+                            var selectedItem = explorer.Selection[1];
+                            if (selectedItem is Outlook.MailItem mail)
                             {
                                 _logger.Log($"Mail im Explorer gefunden: {mail.Subject}");
                                 return mail;
                             }
                             else
                             {
-                                _logger.Log($"Selection ist kein MailItem, sondern: {selection?.GetType().Name ?? "null"}");
+                                _logger.Log($"Selection ist kein MailItem, sondern: {selectedItem?.GetType().Name ?? "null"}");
                             }
                         }
                     }
