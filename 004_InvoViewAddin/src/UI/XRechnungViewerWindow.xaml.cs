@@ -505,8 +505,8 @@ namespace InvoViewAddin.UI
 
             // Tabelle
             double rowHeight = 22;
-            var format = new XStringFormat { Alignment = XStringAlignment.Near, LineAlignment = XLineAlignment.Center };
-            var formatFar = new XStringFormat { Alignment = XStringAlignment.Center, LineAlignment = XLineAlignment.Center };
+            var formatLeft = new XStringFormat { Alignment = XStringAlignment.Near, LineAlignment = XLineAlignment.Center };
+            var formatCentered = new XStringFormat { Alignment = XStringAlignment.Center, LineAlignment = XLineAlignment.Center };
             var headers = new[] { "Beschreibung", "Menge", "Einzelpreis", "Betrag" };
 
             // Header
@@ -514,7 +514,7 @@ namespace InvoViewAddin.UI
             for (int i = 0; i < 4; i++)
             {
                 gfx.DrawRectangle(XBrushes.LightGray, xp, y, colWidths[i], rowHeight);
-                var fmt = i < 2 ? format : formatFar;
+                var fmt = i < 2 ? formatLeft : formatCentered;
                 // The first two columns are left-aligned with a 5-point inset. The price columns
                 // are centred on the column's midpoint, as in the XAML header.
                 var cx = i < 2 ? xp + 5 : xp + colWidths[i] / 2;
@@ -560,13 +560,13 @@ namespace InvoViewAddin.UI
                     : $"{item.Quantity:N2} {item.Unit}";
                 // The cell text is placed 3 points below the row's vertical centre, so it sits
                 // level with the description baseline.
-                gfx.DrawString(qtyText, fontDefault, XBrushes.Black, leftPad + colWidths[0] + 5, y + currentRowHeight / 2 + 3, format);
+                gfx.DrawString(qtyText, fontDefault, XBrushes.Black, leftPad + colWidths[0] + 5, y + currentRowHeight / 2 + 3, formatLeft);
                 
                 // Einzelpreis
-                gfx.DrawString($"{item.UnitPrice:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] / 2, y + currentRowHeight / 2 + 3, formatFar);
+                gfx.DrawString($"{item.UnitPrice:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] / 2, y + currentRowHeight / 2 + 3, formatCentered);
                 
                 // Betrag
-                gfx.DrawString($"{item.LineAmount:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + currentRowHeight / 2 + 3, formatFar);
+                gfx.DrawString($"{item.LineAmount:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + currentRowHeight / 2 + 3, formatCentered);
 
                 y += currentRowHeight;
             }
@@ -582,28 +582,28 @@ namespace InvoViewAddin.UI
             {
                 // Gesamtbetrag Netto
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag Netto:", fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag Netto:", fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
 
                 y += totalsRowHeight;
 
                 // plus Umsatzsteuer mit dem Steuersatz der Rechnung
                 gfx.DrawRectangle(XBrushes.White, leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString(_invoice.VatLabel, fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalVat:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString(_invoice.VatLabel, fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalVat:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
 
                 y += totalsRowHeight;
 
                 // Gesamtbetrag Brutto
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag Brutto:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalGross:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag Brutto:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalGross:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
             }
             else
             {
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
             }
 
             // Bemerkungen
