@@ -251,25 +251,25 @@ namespace InvoViewAddin.UI
             // XAML page is 595 wide with a horizontal padding of 42 on each side, and 595 − 84 =
             // 511, so the table fills the content area exactly.
             double tableWidth = colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3];
-            var bgColor1 = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0xE6, 0xE6, 0xE6));
+            var shadedBackground = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0xE6, 0xE6, 0xE6));
 
             // When TotalVat is zero or negative, only one total line is shown, and it uses
             // TotalNet.
             if (invoice.TotalVat > 0)
             {
                 // Gesamtbetrag Netto
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Netto:", $"{invoice.TotalNet:N2} EUR", bgColor1, false, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Netto:", $"{invoice.TotalNet:N2} EUR", shadedBackground, false, tableWidth));
 
                 // plus Umsatzsteuer mit dem Steuersatz der Rechnung
                 TotalsPanel.Children.Add(CreateTotalRow(invoice.VatLabel, $"{invoice.TotalVat:N2} EUR", Brushes.White, false, tableWidth));
 
                 // Gesamtbetrag Brutto
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Brutto:", $"{invoice.TotalGross:N2} EUR", bgColor1, true, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Brutto:", $"{invoice.TotalGross:N2} EUR", shadedBackground, true, tableWidth));
             }
             else
             {
                 // Nur Gesamtbetrag
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag:", $"{invoice.TotalNet:N2} EUR", bgColor1, true, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag:", $"{invoice.TotalNet:N2} EUR", shadedBackground, true, tableWidth));
             }
         }
 
