@@ -480,7 +480,7 @@ namespace InvoViewAddin.UI
             }
 
             // Rechte Spalte zurücksetzen
-            double rightX = pageWidth - 42 - 120;
+            double rightX = pageWidth - leftPad - 120;
             // The right column starts at the same height as the recipient block, so both blocks
             // begin on one baseline.
             double rightY = startY;
@@ -500,7 +500,7 @@ namespace InvoViewAddin.UI
             // Titel links
             gfx.DrawString($"Rechnung Nr. {_invoice.InvoiceNumber}", fontTitle, XBrushes.Black, custX, y);
             // Datum rechts
-            gfx.DrawString($"Datum: {_invoice.InvoiceDate:dd.MM.yyyy}", fontDefault, XBrushes.Black, pageWidth - 42, y, XStringFormats.TopRight);
+            gfx.DrawString($"Datum: {_invoice.InvoiceDate:dd.MM.yyyy}", fontDefault, XBrushes.Black, pageWidth - leftPad, y, XStringFormats.TopRight);
             y += 30;
 
             // Tabelle
