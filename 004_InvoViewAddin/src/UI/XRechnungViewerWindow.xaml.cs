@@ -688,14 +688,14 @@ namespace InvoViewAddin.UI
 
                 try
                 {
-                    var printProcess = new ProcessStartInfo
+                    var printStartInfo = new ProcessStartInfo
                     {
                         FileName = tempPath,
                         UseShellExecute = true,
                         Verb = "print"
                     };
                     // The "print" verb hands the file to the shell's registered PDF handler.
-                    Process.Start(printProcess);
+                    Process.Start(printStartInfo);
                 }
                 catch
                 {
