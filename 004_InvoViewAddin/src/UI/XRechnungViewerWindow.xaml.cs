@@ -130,8 +130,7 @@ namespace InvoViewAddin.UI
             CompanyLineText.Text = sellerInfo;
             
             // Unterstrich unter Absenderangabe - Breite dynamisch basierend auf Text
-            double underlineWidth = MeasureTextWidth(sellerInfo, 9);
-            CompanyLineUnderline.Width = underlineWidth;
+            CompanyLineUnderline.Width = MeasureTextWidth(sellerInfo, 9);
 
             // Empfanger
             CustomerNameText.Text = invoice.BuyerName;
