@@ -130,8 +130,7 @@ namespace InvoViewAddin.UI
             CompanyLineText.Text = sellerInfo;
             
             // Unterstrich unter Absenderangabe - Breite dynamisch basierend auf Text
-            double underlineWidth = MeasureTextWidth(sellerInfo, 9);
-            CompanyLineUnderline.Width = underlineWidth;
+            CompanyLineUnderline.Width = MeasureTextWidth(sellerInfo, 9);
 
             // Empfanger
             CustomerNameText.Text = invoice.BuyerName;
@@ -251,25 +250,25 @@ namespace InvoViewAddin.UI
             // XAML page is 595 wide with a horizontal padding of 42 on each side, and 595 − 84 =
             // 511, so the table fills the content area exactly.
             double tableWidth = colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3];
-            var bgColor1 = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0xE6, 0xE6, 0xE6));
+            var shadedBackground = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0xE6, 0xE6, 0xE6));
 
             // When TotalVat is zero or negative, only one total line is shown, and it uses
             // TotalNet.
             if (invoice.TotalVat > 0)
             {
                 // Gesamtbetrag Netto
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Netto:", $"{invoice.TotalNet:N2} EUR", bgColor1, false, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Netto:", $"{invoice.TotalNet:N2} EUR", shadedBackground, false, tableWidth));
 
                 // plus Umsatzsteuer mit dem Steuersatz der Rechnung
                 TotalsPanel.Children.Add(CreateTotalRow(invoice.VatLabel, $"{invoice.TotalVat:N2} EUR", Brushes.White, false, tableWidth));
 
                 // Gesamtbetrag Brutto
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Brutto:", $"{invoice.TotalGross:N2} EUR", bgColor1, true, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag Brutto:", $"{invoice.TotalGross:N2} EUR", shadedBackground, true, tableWidth));
             }
             else
             {
                 // Nur Gesamtbetrag
-                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag:", $"{invoice.TotalNet:N2} EUR", bgColor1, true, tableWidth));
+                TotalsPanel.Children.Add(CreateTotalRow("Gesamtbetrag:", $"{invoice.TotalNet:N2} EUR", shadedBackground, true, tableWidth));
             }
         }
 
@@ -480,7 +479,7 @@ namespace InvoViewAddin.UI
             }
 
             // Rechte Spalte zurücksetzen
-            double rightX = pageWidth - 42 - 120;
+            double rightX = pageWidth - leftPad - 120;
             // The right column starts at the same height as the recipient block, so both blocks
             // begin on one baseline.
             double rightY = startY;
@@ -500,13 +499,13 @@ namespace InvoViewAddin.UI
             // Titel links
             gfx.DrawString($"Rechnung Nr. {_invoice.InvoiceNumber}", fontTitle, XBrushes.Black, custX, y);
             // Datum rechts
-            gfx.DrawString($"Datum: {_invoice.InvoiceDate:dd.MM.yyyy}", fontDefault, XBrushes.Black, pageWidth - 42, y, XStringFormats.TopRight);
+            gfx.DrawString($"Datum: {_invoice.InvoiceDate:dd.MM.yyyy}", fontDefault, XBrushes.Black, pageWidth - leftPad, y, XStringFormats.TopRight);
             y += 30;
 
             // Tabelle
             double rowHeight = 22;
-            var format = new XStringFormat { Alignment = XStringAlignment.Near, LineAlignment = XLineAlignment.Center };
-            var formatFar = new XStringFormat { Alignment = XStringAlignment.Center, LineAlignment = XLineAlignment.Center };
+            var formatLeft = new XStringFormat { Alignment = XStringAlignment.Near, LineAlignment = XLineAlignment.Center };
+            var formatCentered = new XStringFormat { Alignment = XStringAlignment.Center, LineAlignment = XLineAlignment.Center };
             var headers = new[] { "Beschreibung", "Menge", "Einzelpreis", "Betrag" };
 
             // Header
@@ -514,7 +513,7 @@ namespace InvoViewAddin.UI
             for (int i = 0; i < 4; i++)
             {
                 gfx.DrawRectangle(XBrushes.LightGray, xp, y, colWidths[i], rowHeight);
-                var fmt = i < 2 ? format : formatFar;
+                var fmt = i < 2 ? formatLeft : formatCentered;
                 // The first two columns are left-aligned with a 5-point inset. The price columns
                 // are centred on the column's midpoint, as in the XAML header.
                 var cx = i < 2 ? xp + 5 : xp + colWidths[i] / 2;
@@ -560,13 +559,13 @@ namespace InvoViewAddin.UI
                     : $"{item.Quantity:N2} {item.Unit}";
                 // The cell text is placed 3 points below the row's vertical centre, so it sits
                 // level with the description baseline.
-                gfx.DrawString(qtyText, fontDefault, XBrushes.Black, leftPad + colWidths[0] + 5, y + currentRowHeight / 2 + 3, format);
+                gfx.DrawString(qtyText, fontDefault, XBrushes.Black, leftPad + colWidths[0] + 5, y + currentRowHeight / 2 + 3, formatLeft);
                 
                 // Einzelpreis
-                gfx.DrawString($"{item.UnitPrice:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] / 2, y + currentRowHeight / 2 + 3, formatFar);
+                gfx.DrawString($"{item.UnitPrice:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] / 2, y + currentRowHeight / 2 + 3, formatCentered);
                 
                 // Betrag
-                gfx.DrawString($"{item.LineAmount:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + currentRowHeight / 2 + 3, formatFar);
+                gfx.DrawString($"{item.LineAmount:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + currentRowHeight / 2 + 3, formatCentered);
 
                 y += currentRowHeight;
             }
@@ -582,28 +581,28 @@ namespace InvoViewAddin.UI
             {
                 // Gesamtbetrag Netto
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag Netto:", fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag Netto:", fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
 
                 y += totalsRowHeight;
 
                 // plus Umsatzsteuer mit dem Steuersatz der Rechnung
                 gfx.DrawRectangle(XBrushes.White, leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString(_invoice.VatLabel, fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalVat:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString(_invoice.VatLabel, fontDefault, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalVat:N2} EUR", fontDefault, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
 
                 y += totalsRowHeight;
 
                 // Gesamtbetrag Brutto
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag Brutto:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalGross:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag Brutto:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalGross:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
             }
             else
             {
                 gfx.DrawRectangle(new XSolidBrush(XColor.FromArgb(0xE6, 0xE6, 0xE6)), leftPad, y, totalsWidth, totalsRowHeight);
-                gfx.DrawString("Gesamtbetrag:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, format);
-                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatFar);
+                gfx.DrawString("Gesamtbetrag:", fontBold, XBrushes.Black, leftPad + 5, y + totalsRowHeight / 2, formatLeft);
+                gfx.DrawString($"{_invoice.TotalNet:N2} EUR", fontBold, XBrushes.Black, leftPad + colWidths[0] + colWidths[1] + colWidths[2] + colWidths[3] / 2, y + totalsRowHeight / 2, formatCentered);
             }
 
             // Bemerkungen
@@ -688,14 +687,14 @@ namespace InvoViewAddin.UI
 
                 try
                 {
-                    var printProcess = new ProcessStartInfo
+                    var printStartInfo = new ProcessStartInfo
                     {
                         FileName = tempPath,
                         UseShellExecute = true,
                         Verb = "print"
                     };
                     // The "print" verb hands the file to the shell's registered PDF handler.
-                    Process.Start(printProcess);
+                    Process.Start(printStartInfo);
                 }
                 catch
                 {
