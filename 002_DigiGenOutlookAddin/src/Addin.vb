@@ -234,8 +234,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.digigen_rojo24)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mascar24)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.digigen_rojo24)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mascar24)
                     ' This stores the mail index, which is -1 when no index is passed.
                     .DescriptionText = indicedeMail
                 End With
@@ -254,8 +254,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.mail2)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mailmask)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.mail2)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mailmask)
                     .TooltipText = "Guardar mensajes DigiGen"
                     .DescriptionText = indicedeMail
                 End With
@@ -273,8 +273,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.mail2)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mailmask)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.mail2)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mailmask)
                     .TooltipText = "Crear un nuevo correo con expedientes de Digigen"
                 End With
                 AddHandler _btnDigigenCrearCorreo.ClickEvent, AddressOf ImportarClick

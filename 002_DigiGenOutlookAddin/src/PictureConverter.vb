@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The class inherits AxHost only to reach its protected shared picture conversion methods.
 ''' </summary>
-Public Class Imagetopicture
+Public Class PictureConverter
     Inherits System.Windows.Forms.AxHost
 
     Public Sub New()
