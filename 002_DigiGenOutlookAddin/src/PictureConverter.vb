@@ -10,12 +10,10 @@ Public Class PictureConverter
     End Sub
 
     Public Shared Function ImageToIPicture(ByVal image As System.Drawing.Image) As stdole.IPictureDisp
-        Dim p As stdole.IPictureDisp = CType(System.Windows.Forms.AxHost.GetIPictureFromPicture(image), stdole.IPictureDisp)
-        Return p
+        Return CType(System.Windows.Forms.AxHost.GetIPictureFromPicture(image), stdole.IPictureDisp)
     End Function
-    Public Shared Function IPictureToImage(ByVal image As stdole.IPictureDisp) As System.Drawing.Image
-        Dim p As System.Drawing.Image = System.Windows.Forms.AxHost.GetPictureFromIPicture(image)
-        Return p
+    Public Shared Function IPictureToImage(ByVal picture As stdole.IPictureDisp) As System.Drawing.Image
+        Return System.Windows.Forms.AxHost.GetPictureFromIPicture(picture)
     End Function
 
 End Class
