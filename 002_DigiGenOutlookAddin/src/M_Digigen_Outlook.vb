@@ -26,15 +26,15 @@ Module M_Digigen_Outlook
                 Exit Sub
             End Try
 
-            Dim strAdjunto As Object
+            Dim adjuntosMensaje As Object
             If olAdjuntos.Count = 1 Then
-                strAdjunto = olAdjuntos.Item(1)
+                adjuntosMensaje = olAdjuntos.Item(1)
                 ' One call per selected message. vcopiar and both True flags are passed through
                 ' unchanged.
-                objDigiGen.ProcesarArchivoDigiGen(strAdjunto, vcopiar, True, True)
+                objDigiGen.ProcesarArchivoDigiGen(adjuntosMensaje, vcopiar, True, True)
             Else
-                For Each strAdjunto In olAdjuntos
-                    objDigiGen.ProcesarArchivoDigiGen(strAdjunto, vcopiar, True, True)
+                For Each adjuntosMensaje In olAdjuntos
+                    objDigiGen.ProcesarArchivoDigiGen(adjuntosMensaje, vcopiar, True, True)
                 Next
             End If
 
@@ -48,8 +48,8 @@ Module M_Digigen_Outlook
         Try
             ' An empty string comes back only after RutaCarpetaSinProcesar has already shown the
             ' install error.
-            Dim strFechaSinProcesar As String = RutaCarpetaSinProcesar()
-            If (strFechaSinProcesar = "") Then Exit Sub
+            Dim strCarpetaSinProcesar As String = RutaCarpetaSinProcesar()
+            If (strCarpetaSinProcesar = "") Then Exit Sub
             ' Only the first selected item is used. If it is not a MailItem, the cast throws and
             ' the outer handler shows the message.
             Dim adjuntos As OutlookApi.Attachments = CType(New OutlookApi.Application().ActiveExplorer().Selection(1), OutlookApi.MailItem).Attachments
@@ -61,7 +61,7 @@ Module M_Digigen_Outlook
             For Each adjunto As OutlookApi.Attachment In adjuntos
                 ' The folder path is concatenated directly, so it must end with a separator.
                 ' GetFileName keeps only the file part of the attachment name.
-                adjunto.SaveAsFile(strFechaSinProcesar & Path.GetFileName(adjunto.FileName))
+                adjunto.SaveAsFile(strCarpetaSinProcesar & Path.GetFileName(adjunto.FileName))
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -107,7 +107,7 @@ Module M_Digigen_Outlook
         Dim olApp = New OutlookApi.Application
         Try
             ' Any selected item counts here, whatever its type.
-            If CType(olApp.ActiveExplorer.Selection.Count, Int32) > 0 Then Return True
+            If olApp.ActiveExplorer.Selection.Count > 0 Then Return True
 
         Catch ex As Exception
             ' This path is reached without a readable explorer selection, and it reports whether
@@ -243,8 +243,8 @@ Module M_Digigen_Outlook
     Public Const olSyncObjects = 73
     Public Const olSelection = 74
     Public Const olLink = 75
-    Public Const PublicConstolLinks = 76
-    Public Const PublicConstolSearch = 77
+    Public Const olLinks = 76
+    Public Const olSearch = 77
     Public Const olResults = 78
     Public Const olViews = 79
     Public Const olView = 80
