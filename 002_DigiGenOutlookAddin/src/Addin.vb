@@ -350,25 +350,25 @@ Public Class Addin
             End If
             Dim saveMessageDialog As New SaveMessage
             saveMessageDialog.ShowDialog()
-            Dim mensajesDlgResult As DialogResult = saveMessageDialog.ActionResult
+            Dim formatoElegido As Integer = saveMessageDialog.ActionResult
             saveMessageDialog.Close()
             saveMessageDialog.Dispose()
-            ' A result of -1 means the save dialog was cancelled. Abort selects .msg, and any
+            ' A result of -1 means the save dialog was cancelled. olMSG selects .msg, and any
             ' other result selects .txt.
-            If mensajesDlgResult = -1 Then
+            If formatoElegido = -1 Then
                 MessageBox.Show("Ha pulsado en cancelar", "El usuario ha cancelado", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            Dim formatFile As Integer = IIf(mensajesDlgResult = DialogResult.Abort, OlSaveAsType.olMSG, OlSaveAsType.olTXT)
+            Dim formatFile As Integer = IIf(formatoElegido = OlSaveAsType.olMSG, OlSaveAsType.olMSG, OlSaveAsType.olTXT)
             For Each mssg As NetOffice.OutlookApi.MailItem In mensajesSeleccionados
                 ' CreateDirectory does nothing when the folder already exists.
                 Dim tmp As String = System.IO.Path.GetTempPath()
                 System.IO.Directory.CreateDirectory(tmp)
                 ' The extension must match the format chosen above. "Re: Informe 3/5" becomes "Re
                 ' Informe 35.msg", and two messages with the same subject share one path.
-                Dim subject As String = Path.Combine(tmp, CleanFileName(mssg.Subject) & IIf(mensajesDlgResult = DialogResult.Abort, ".msg", ".txt"))
-                mssg.SaveAs(subject, formatFile)
-                _digigenOutlook.DigiGen.ProcesarArchivoDigiGen(subject, False, True, True, False)
+                Dim rutaArchivo As String = Path.Combine(tmp, CleanFileName(mssg.Subject) & IIf(formatoElegido = OlSaveAsType.olMSG, ".msg", ".txt"))
+                mssg.SaveAs(rutaArchivo, formatFile)
+                _digigenOutlook.DigiGen.ProcesarArchivoDigiGen(rutaArchivo, False, True, True, False)
             Next
 
         Catch ex As Exception

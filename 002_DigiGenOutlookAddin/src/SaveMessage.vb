@@ -28,14 +28,12 @@ Public Class SaveMessage
     End Sub
 
     Private Sub btnFormatoOutlook_Click(sender As System.Object, e As System.EventArgs) Handles btnFormatoOutlook.Click
-        ' This matches olMSG.
-        ActionResult = 3
+        ActionResult = olMSG
         Me.Close()
     End Sub
 
     Private Sub btnFormatoTexto_Click(sender As System.Object, e As System.EventArgs) Handles btnFormatoTexto.Click
-        ' This matches olTXT.
-        ActionResult = 0
+        ActionResult = olTXT
         Me.Close()
     End Sub
 
