@@ -99,7 +99,7 @@ Public Class Addin
 
 
         CrearBarraDigiGen(commandBars, _btnBgDigiGen, _btnBgGuardarMensajes)
-        If (Convert.ToInt16((CType(Me.Application, NetOffice.OutlookApi.Application)).Version.Split(New Char() {"."c})(0)) > 11) Then
+        If (Convert.ToInt16(Me.Application.Version.Split(New Char() {"."c})(0)) > 11) Then
             commandBars("DigiGenBar").Visible = False
         End If
     End Sub
@@ -194,10 +194,10 @@ Public Class Addin
     ''' <summary>
     ''' If no method is marked as the register error handler, the exception goes no further.
     ''' </summary>
-    Private Shared Sub RaiseStaticErrorHandlerMethod(ByVal type As Type, ByVal methodKing As RegisterErrorMethodKind, ByVal ex As Exception)
+    Private Shared Sub RaiseStaticErrorHandlerMethod(ByVal type As Type, ByVal methodKind As RegisterErrorMethodKind, ByVal ex As Exception)
         Dim method As MethodInfo = AttributeHelper.GetRegisterErrorMethod(type)
         If (Not IsNothing(method)) Then
-            method.Invoke(Nothing, New Object() {methodKing, ex})
+            method.Invoke(Nothing, New Object() {methodKind, ex})
         End If
     End Sub
     ''' <summary>
@@ -437,9 +437,8 @@ Public Class Addin
     ''' The command bar button is passed only to fit the signature. DigiGenClick never reads it.
     ''' </summary>
     Public Sub DigiGenRibbonclick(control As IRibbonControl)
-        Dim button As NetOffice.OfficeApi.CommandBarButton = _btnBgDigiGen
         Dim canceldefault As Boolean = False
-        DigiGenClick(button, canceldefault)
+        DigiGenClick(_btnBgDigiGen, canceldefault)
 
 
 
@@ -447,9 +446,8 @@ Public Class Addin
 
 
     Public Sub GuardarMensajesRibbonclick(control As IRibbonControl)
-        Dim button As NetOffice.OfficeApi.CommandBarButton = _btnBgGuardarMensajes
         Dim canceldefault As Boolean = False
-        MensajesClick(button, canceldefault)
+        MensajesClick(_btnBgGuardarMensajes, canceldefault)
 
     End Sub
     Public Sub ObtenerDesdeDigigenRibbonclick(control As IRibbonControl)
