@@ -342,7 +342,7 @@ Public Class Addin
     Private Sub MensajesClick(ByVal button As NetOffice.OfficeApi.CommandBarButton, ByRef canceldefault As Boolean)
         Try
 
-            Dim mensajesSeleccionados As List(Of NetOffice.OutlookApi.MailItem) = _digigenOutlook.ObtenerMensajesSeleccioandos
+            Dim mensajesSeleccionados As List(Of NetOffice.OutlookApi.MailItem) = _digigenOutlook.ObtenerMensajesSeleccionados
             If mensajesSeleccionados.Count = 0 Then
                 MessageBox.Show("No ha seleccionado ningún mensaje. Por favor, seleccione un mensaje",
                                 "No ha seleccionado mensaje", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -26,7 +26,7 @@ Public Class DigiGenOutlook
     ''' <summary>
     ''' Returns the selected mails. Items that are not mails, such as meeting requests, are left out.
     ''' </summary>
-    Public Function ObtenerMensajesSeleccioandos() As List(Of MailItem)
+    Public Function ObtenerMensajesSeleccionados() As List(Of MailItem)
         Dim mensajes As New List(Of MailItem)
         Dim elementos As New List(Of Object)
         Try
@@ -51,7 +51,7 @@ Public Class DigiGenOutlook
     ''' </summary>
     Public Function ObtenerListaAdjuntosSeleccionVentanaActual() As List(Of CurrentMessageModel)
         Dim mensajesConAdjuntos As New List(Of CurrentMessageModel)
-        For Each mensaje As MailItem In ObtenerMensajesSeleccioandos()
+        For Each mensaje As MailItem In ObtenerMensajesSeleccionados()
             If mensaje.Attachments.Count > 0 Then
                 mensajesConAdjuntos.Add(New CurrentMessageModel With {.Subject = mensaje.Subject, .Adjuntos = mensaje.Attachments})
             End If
