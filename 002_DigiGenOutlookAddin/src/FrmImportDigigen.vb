@@ -8,7 +8,7 @@ Imports NetOffice.OutlookApi.Enums
 ''' </summary>
 Public Class FrmImportDigigen
 
-    Private _digiGenOutlooK As DigiGenOutlook
+    Private _digiGenOutlook As DigiGenOutlook
 
     Public Sub New(ByVal digiGenOutlook As DigiGenOutlook)
 
@@ -16,7 +16,7 @@ Public Class FrmImportDigigen
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
-        _digiGenOutlooK = digiGenOutlook
+        _digiGenOutlook = digiGenOutlook
     End Sub
 
     Private Sub FrmImportDigigen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -44,7 +44,7 @@ Public Class FrmImportDigigen
         End If
 
         'Creamos el nuevo correo con los expedientes seleccionados como adjuntos
-        Dim nuevoCorreo As MailItem = _digiGenOutlooK.OutlookApplicationContext.CreateItem(OlItemType.olMailItem)
+        Dim nuevoCorreo As MailItem = _digiGenOutlook.OutlookApplicationContext.CreateItem(OlItemType.olMailItem)
         For Each documento As DocumentoModel In ListBox1.SelectedItems
             nuevoCorreo.Attachments.Add(documento.FullPath)
         Next

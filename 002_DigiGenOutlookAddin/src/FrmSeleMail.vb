@@ -8,7 +8,7 @@ Public Class FrmSeleMail
     Dim _currentMessageList As List(Of CurrentMessageModel)
     Dim _colAdjuntos As Dictionary(Of String, List(Of Attachments))
 
-    Private _digiGenOutlooK As DigiGenOutlook
+    Private _digiGenOutlook As DigiGenOutlook
 
 
     Public Sub New(ByVal digiGenOutlook As DigiGenOutlook)
@@ -17,7 +17,7 @@ Public Class FrmSeleMail
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
-        _digiGenOutlooK = digiGenOutlook
+        _digiGenOutlook = digiGenOutlook
     End Sub
 
 
@@ -28,7 +28,7 @@ Public Class FrmSeleMail
     ''' </summary>
     Public Function ObtenerAdjuntosDeLaVentanaActiva() As Boolean
 
-        _currentMessageList = _digiGenOutlooK.ObtenerListaAdjuntosSeleccionVentanaActual
+        _currentMessageList = _digiGenOutlook.ObtenerListaAdjuntosSeleccionVentanaActual
 
         If _currentMessageList.Count = 0 Then
             Return False
@@ -65,14 +65,14 @@ Public Class FrmSeleMail
         If ListBox1.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
         Else
-            For Each irA As Object In Me.ListBox1.SelectedItems
+            For Each selectedItem As Object In Me.ListBox1.SelectedItems
 
                 Dim attachs As Attachments
 
                 If _currentMessageList.Count > 1 Then
                     ' Takes the text after the tab and drops the 9-character prefix. For example,
                     ' "a.pdf" + tab + "[Asunto]:Factura" gives "Factura".
-                    Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                    Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                     ' Attachments come from the first message, in list order, with that subject.
                     attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                 Else
@@ -81,7 +81,7 @@ Public Class FrmSeleMail
 
                 For Each attach As Attachment In attachs
                     'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                    Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
+                    Dim selectedName As String = selectedItem.ToString.Split(vbTab)(0).Trim()
                     ' Only the attachment with the listed name is saved and processed.
                     If attach.FileName = selectedName Then
                         'Localizamos el directorio de temporales del SO
@@ -115,12 +115,12 @@ Public Class FrmSeleMail
                 MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Else
 
-                For Each irA As Object In Me.ListBox1.SelectedItems
+                For Each selectedItem As Object In Me.ListBox1.SelectedItems
 
                     Dim attachs As Attachments
 
                     If _currentMessageList.Count > 1 Then
-                        Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                        Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                         attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                     Else
                         attachs = _currentMessageList.FirstOrDefault.Adjuntos
@@ -128,7 +128,7 @@ Public Class FrmSeleMail
 
                     For Each attach As Attachment In attachs
                         'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                        If attach.FileName = irA.ToString.Split(vbTab)(0).Trim() Then
+                        If attach.FileName = selectedItem.ToString.Split(vbTab)(0).Trim() Then
                             attach.SaveAsFile(Path.Combine(sCarpetaSinProcesarDigiGen, Path.GetFileName(attach.FileName)))
                         End If
                     Next
@@ -180,12 +180,12 @@ Public Class FrmSeleMail
         Dim docPathBuilder As StringBuilder = New StringBuilder()
         Dim digigenPath As String = String.Empty
 
-        For Each irA As Object In Me.ListBox1.SelectedItems
+        For Each selectedItem As Object In Me.ListBox1.SelectedItems
 
             Dim attachs As Attachments
 
             If _currentMessageList.Count > 1 Then
-                Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                 attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
             Else
                 attachs = _currentMessageList.FirstOrDefault.Adjuntos
@@ -193,7 +193,7 @@ Public Class FrmSeleMail
 
             For Each attach As Attachment In attachs
                 'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
+                Dim selectedName As String = selectedItem.ToString.Split(vbTab)(0).Trim()
                 If attach.FileName = selectedName Then
                     'Localizamos el directorio de temporales del SO
                     Dim tempFilePath As String = Path.Combine(Path.GetTempPath(), Path.GetFileName(attach.FileName))
