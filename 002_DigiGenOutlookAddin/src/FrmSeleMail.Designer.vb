@@ -30,7 +30,7 @@ Partial Class FrmSeleMail
         Me.cmseleccionar = New System.Windows.Forms.Button()
         Me.cmdeseleccionar = New System.Windows.Forms.Button()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.cmpreview = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -103,21 +103,21 @@ Partial Class FrmSeleMail
         Me.PictureBox1.TabIndex = 7
         Me.PictureBox1.TabStop = False
         '
-        'Button1
+        'cmpreview
         '
-        Me.Button1.Location = New System.Drawing.Point(853, 207)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(124, 56)
-        Me.Button1.TabIndex = 8
-        Me.Button1.Text = "Abrir documentos en Digigen Preview"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.cmpreview.Location = New System.Drawing.Point(853, 207)
+        Me.cmpreview.Name = "cmpreview"
+        Me.cmpreview.Size = New System.Drawing.Size(124, 56)
+        Me.cmpreview.TabIndex = 8
+        Me.cmpreview.Text = "Abrir documentos en Digigen Preview"
+        Me.cmpreview.UseVisualStyleBackColor = True
         '
         'FrmSeleMail
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(989, 528)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.cmpreview)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.cmdeseleccionar)
         Me.Controls.Add(Me.cmseleccionar)
@@ -141,5 +141,5 @@ Partial Class FrmSeleMail
     Friend WithEvents cmseleccionar As System.Windows.Forms.Button
     Friend WithEvents cmdeseleccionar As System.Windows.Forms.Button
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents cmpreview As System.Windows.Forms.Button
 End Class

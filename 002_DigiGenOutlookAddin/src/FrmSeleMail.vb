@@ -166,7 +166,7 @@ Public Class FrmSeleMail
         cmdigigen.Focus()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub cmpreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmpreview.Click
         ' Preview takes a single document. A multiple selection is cleared rather than trimmed.
         If ListBox1.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")

@@ -146,7 +146,7 @@ Public Class AddinTests
         Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
         Dim formulario = AbrirAdjuntos(_presupuesto)
         formulario.ListBox1.SetSelected(0, True)
-        Assert.Empty(Dialogos.Cerrando(Sub() formulario.Button1.PerformClick()))
+        Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick()))
         Assert.Equal({Path.Combine(Path.GetTempPath(), "presupuesto.pdf")}, ArchivosDelVisor())
         Assert.True(formulario.IsDisposed)
     End Sub
@@ -157,7 +157,7 @@ Public Class AddinTests
         For Each elegido In {"albaran.pdf", "factura.pdf"}
             Dim formulario = AbrirAdjuntos(_respuesta, _factura)
             formulario.ListBox1.SetSelected(formulario.ListBox1.FindString(elegido), True)
-            Assert.Empty(Dialogos.Cerrando(Sub() formulario.Button1.PerformClick()))
+            Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick()))
             Assert.Equal({Path.Combine(Path.GetTempPath(), elegido)}, ArchivosDelVisor())
         Next
     End Sub
@@ -167,7 +167,7 @@ Public Class AddinTests
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Lorvivex", False)
         Dim formulario = AbrirAdjuntos(_factura)
         formulario.ListBox1.SetSelected(0, True)
-        Dim avisos = Dialogos.Cerrando(Sub() formulario.Button1.PerformClick())
+        Dim avisos = Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick())
         Assert.Equal("No puedo localizar DigigenPreview. Pruebe a instalar Digigen.", Assert.Single(avisos))
         Assert.False(formulario.IsDisposed)
     End Sub
