@@ -23,7 +23,7 @@ Partial Class FrmImportDigigen
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.ListBox1 = New System.Windows.Forms.ListBox()
+        Me.lstExpedientes = New System.Windows.Forms.ListBox()
         Me.cmcrear = New System.Windows.Forms.Button()
         Me.cmsalir = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -37,16 +37,16 @@ Partial Class FrmImportDigigen
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "Seleccione los expedientes de Digigen que desea adjuntar al nuevo correo."
         '
-        'ListBox1
+        'lstExpedientes
         '
-        Me.ListBox1.DisplayMember = "Name"
-        Me.ListBox1.FormattingEnabled = True
-        Me.ListBox1.HorizontalScrollbar = True
-        Me.ListBox1.Location = New System.Drawing.Point(12, 34)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
-        Me.ListBox1.Size = New System.Drawing.Size(460, 303)
-        Me.ListBox1.TabIndex = 1
+        Me.lstExpedientes.DisplayMember = "Name"
+        Me.lstExpedientes.FormattingEnabled = True
+        Me.lstExpedientes.HorizontalScrollbar = True
+        Me.lstExpedientes.Location = New System.Drawing.Point(12, 34)
+        Me.lstExpedientes.Name = "lstExpedientes"
+        Me.lstExpedientes.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
+        Me.lstExpedientes.Size = New System.Drawing.Size(460, 303)
+        Me.lstExpedientes.TabIndex = 1
         '
         'cmcrear
         '
@@ -73,7 +73,7 @@ Partial Class FrmImportDigigen
         Me.ClientSize = New System.Drawing.Size(614, 349)
         Me.Controls.Add(Me.cmsalir)
         Me.Controls.Add(Me.cmcrear)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.lstExpedientes)
         Me.Controls.Add(Me.Label1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -84,7 +84,7 @@ Partial Class FrmImportDigigen
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents lstExpedientes As System.Windows.Forms.ListBox
     Friend WithEvents cmcrear As System.Windows.Forms.Button
     Friend WithEvents cmsalir As System.Windows.Forms.Button
 End Class

@@ -33,19 +33,19 @@ Public Class FrmImportDigigen
 
         Dim sCarpetaDigiGen As String = opcdg.GetCarpetaSinProcesarObmeza
         For Each archivo As String In Directory.GetFiles(sCarpetaDigiGen)
-            ListBox1.Items.Add(New DocumentoModel With {.FullPath = archivo, .Name = Path.GetFileName(archivo)})
+            lstExpedientes.Items.Add(New DocumentoModel With {.FullPath = archivo, .Name = Path.GetFileName(archivo)})
         Next
     End Sub
 
     Private Sub cmcrear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmcrear.Click
-        If ListBox1.SelectedItems.Count = 0 Then
+        If lstExpedientes.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Return
         End If
 
         'Creamos el nuevo correo con los expedientes seleccionados como adjuntos
         Dim nuevoCorreo As MailItem = _digiGenOutlook.OutlookApplicationContext.CreateItem(OlItemType.olMailItem)
-        For Each documento As DocumentoModel In ListBox1.SelectedItems
+        For Each documento As DocumentoModel In lstExpedientes.SelectedItems
             nuevoCorreo.Attachments.Add(documento.FullPath)
         Next
         nuevoCorreo.Display()

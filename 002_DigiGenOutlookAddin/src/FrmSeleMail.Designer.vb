@@ -23,7 +23,7 @@ Partial Class FrmSeleMail
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmSeleMail))
-        Me.ListBox1 = New System.Windows.Forms.ListBox()
+        Me.lstAdjuntos = New System.Windows.Forms.ListBox()
         Me.cmdigigen = New System.Windows.Forms.Button()
         Me.cmenviar = New System.Windows.Forms.Button()
         Me.cmsalir = New System.Windows.Forms.Button()
@@ -34,18 +34,18 @@ Partial Class FrmSeleMail
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'ListBox1
+        'lstAdjuntos
         '
-        Me.ListBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ListBox1.FormattingEnabled = True
-        Me.ListBox1.HorizontalScrollbar = True
-        Me.ListBox1.ItemHeight = 25
-        Me.ListBox1.Location = New System.Drawing.Point(12, 83)
-        Me.ListBox1.Margin = New System.Windows.Forms.Padding(6)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
-        Me.ListBox1.Size = New System.Drawing.Size(832, 404)
-        Me.ListBox1.TabIndex = 0
+        Me.lstAdjuntos.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstAdjuntos.FormattingEnabled = True
+        Me.lstAdjuntos.HorizontalScrollbar = True
+        Me.lstAdjuntos.ItemHeight = 25
+        Me.lstAdjuntos.Location = New System.Drawing.Point(12, 83)
+        Me.lstAdjuntos.Margin = New System.Windows.Forms.Padding(6)
+        Me.lstAdjuntos.Name = "lstAdjuntos"
+        Me.lstAdjuntos.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
+        Me.lstAdjuntos.Size = New System.Drawing.Size(832, 404)
+        Me.lstAdjuntos.TabIndex = 0
         '
         'cmdigigen
         '
@@ -124,7 +124,7 @@ Partial Class FrmSeleMail
         Me.Controls.Add(Me.cmsalir)
         Me.Controls.Add(Me.cmenviar)
         Me.Controls.Add(Me.cmdigigen)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.lstAdjuntos)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -134,7 +134,7 @@ Partial Class FrmSeleMail
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents lstAdjuntos As System.Windows.Forms.ListBox
     Friend WithEvents cmdigigen As System.Windows.Forms.Button
     Friend WithEvents cmenviar As System.Windows.Forms.Button
     Friend WithEvents cmsalir As System.Windows.Forms.Button

@@ -42,9 +42,9 @@ Public Class FrmSeleMail
                 ' The click handlers split on that tab to find the owning message, so these
                 ' formats must stay in step.
                 If _currentMessageList.Count > 1 Then
-                    ListBox1.Items.Add(attachmentCurrentMessage.FileName + vbTab + "[Asunto]:" + currentSubject)
+                    lstAdjuntos.Items.Add(attachmentCurrentMessage.FileName + vbTab + "[Asunto]:" + currentSubject)
                 Else
-                    ListBox1.Items.Add(attachmentCurrentMessage.FileName)
+                    lstAdjuntos.Items.Add(attachmentCurrentMessage.FileName)
                 End If
             Next
         Next
@@ -62,10 +62,10 @@ Public Class FrmSeleMail
         ' registered even when nothing is selected.
         escan = CreateObject("ObmezaDigiGen.ClsEscanDigiGen")
 
-        If ListBox1.SelectedItems.Count = 0 Then
+        If lstAdjuntos.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
         Else
-            For Each selectedItem As Object In Me.ListBox1.SelectedItems
+            For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
                 Dim attachs As Attachments
 
@@ -96,7 +96,7 @@ Public Class FrmSeleMail
             Next
         End If
         ' The selection is cleared whether or not anything was processed.
-        ListBox1.ClearSelected()
+        lstAdjuntos.ClearSelected()
     End Sub
 
     Private Sub cmenviar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmenviar.Click
@@ -111,11 +111,11 @@ Public Class FrmSeleMail
             'Obtenemos la carpeta de digigen donde las vamos a dejar
             Dim sCarpetaSinProcesarDigiGen As String = opcdg.GetCarpetaSinProcesarObmeza
 
-            If ListBox1.SelectedItems.Count = 0 Then
+            If lstAdjuntos.SelectedItems.Count = 0 Then
                 MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Else
 
-                For Each selectedItem As Object In Me.ListBox1.SelectedItems
+                For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
                     Dim attachs As Attachments
 
@@ -135,7 +135,7 @@ Public Class FrmSeleMail
 
                 Next
                 MsgBox("Los archivos han sido enviados a la carpeta de Expedientes sin Procesar. Para poder procesarlos en otro momento deberá de recoger desde archivo en DigiGen.", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
-                ListBox1.ClearSelected()
+                lstAdjuntos.ClearSelected()
             End If
         Catch ex As Exception
             ' The loop stops at the first failure. Files already saved stay in the folder, and the
@@ -154,13 +154,13 @@ Public Class FrmSeleMail
 
 
     Private Sub cmdeseleccionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdeseleccionar.Click
-        ListBox1.ClearSelected()
+        lstAdjuntos.ClearSelected()
     End Sub
 
     Private Sub cmseleccionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmseleccionar.Click
         Dim i As Integer
-        For i = 0 To Me.ListBox1.Items.Count - 1
-            ListBox1.SetSelected(i, True)
+        For i = 0 To Me.lstAdjuntos.Items.Count - 1
+            lstAdjuntos.SetSelected(i, True)
         Next
         ' Focus moves to Procesar so Enter processes the full selection.
         cmdigigen.Focus()
@@ -168,19 +168,19 @@ Public Class FrmSeleMail
 
     Private Sub cmpreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmpreview.Click
         ' Preview takes a single document. A multiple selection is cleared rather than trimmed.
-        If ListBox1.SelectedItems.Count = 0 Then
+        If lstAdjuntos.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Return
-        ElseIf ListBox1.SelectedItems.Count > 1 Then
+        ElseIf lstAdjuntos.SelectedItems.Count > 1 Then
             MsgBox("Solo puede enviar a Digigen Preview un documento a la vez", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
-            ListBox1.ClearSelected()
+            lstAdjuntos.ClearSelected()
             Return
         End If
 
         Dim docPathBuilder As StringBuilder = New StringBuilder()
         Dim digigenPath As String = String.Empty
 
-        For Each selectedItem As Object In Me.ListBox1.SelectedItems
+        For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
             Dim attachs As Attachments
 

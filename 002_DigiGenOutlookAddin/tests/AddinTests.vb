@@ -79,7 +79,7 @@ Public Class AddinTests
         Dim formulario = AbrirAdjuntos(_factura, _presupuesto)
         Assert.Equal({"factura.pdf" & vbTab & "[Asunto]:Factura marzo",
                       "presupuesto.pdf" & vbTab & "[Asunto]:Presupuesto obra",
-                      "plano.png" & vbTab & "[Asunto]:Presupuesto obra"}, formulario.ListBox1.Items.Cast(Of String)())
+                      "plano.png" & vbTab & "[Asunto]:Presupuesto obra"}, formulario.lstAdjuntos.Items.Cast(Of String)())
     End Sub
 
     <Fact>
@@ -93,20 +93,20 @@ Public Class AddinTests
     <Fact>
     Public Sub ProcesarEntregaADigiGenSoloElAdjuntoElegidoDelCorreoDeSuAsunto()
         Dim formulario = AbrirAdjuntos(_factura, _presupuesto)
-        formulario.ListBox1.SetSelected(2, True)
+        formulario.lstAdjuntos.SetSelected(2, True)
         Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmdigigen.PerformClick()))
         Assert.Equal({"plano.png"}, Archivos("Entrada"))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Path.GetTempPath(), "plano.png")), File.ReadAllBytes(Path.Combine(_carpeta, "Entrada", "plano.png")))
-        Assert.Empty(formulario.ListBox1.SelectedItems)
+        Assert.Empty(formulario.lstAdjuntos.SelectedItems)
     End Sub
 
     <Fact>
     Public Sub ProcesarConAsuntosYNombresQueSeContienenTomaSoloElAdjuntoElegido()
         Dim formulario = AbrirAdjuntos(_respuesta, _factura)
-        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("albaran.pdf"), True)
+        formulario.lstAdjuntos.SetSelected(formulario.lstAdjuntos.FindString("albaran.pdf"), True)
         Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmdigigen.PerformClick()))
         Assert.Equal({"albaran.pdf"}, Archivos("Entrada"))
-        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("factura.pdf"), True)
+        formulario.lstAdjuntos.SetSelected(formulario.lstAdjuntos.FindString("factura.pdf"), True)
         Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmdigigen.PerformClick()))
         Assert.Equal({"albaran.pdf", "factura.pdf"}, Archivos("Entrada"))
     End Sub
@@ -114,8 +114,8 @@ Public Class AddinTests
     <Fact>
     Public Sub EnviarGuardaElAdjuntoEnExpedientesSinProcesar()
         Dim formulario = AbrirAdjuntos(_factura)
-        Assert.Equal({"factura.pdf"}, formulario.ListBox1.Items.Cast(Of String)())
-        formulario.ListBox1.SetSelected(0, True)
+        Assert.Equal({"factura.pdf"}, formulario.lstAdjuntos.Items.Cast(Of String)())
+        formulario.lstAdjuntos.SetSelected(0, True)
         Dim avisos = Dialogos.Cerrando(Sub() formulario.cmenviar.PerformClick())
         Assert.Equal({"factura.pdf"}, Archivos("SinProcesar"))
         Assert.Contains("Expedientes sin Procesar", Assert.Single(avisos))
@@ -124,7 +124,7 @@ Public Class AddinTests
     <Fact>
     Public Sub EnviarTomaElAdjuntoDelCorreoDeSuAsuntoAunqueOtroAsuntoLoContenga()
         Dim formulario = AbrirAdjuntos(_respuesta, _factura)
-        formulario.ListBox1.SetSelected(formulario.ListBox1.FindString("factura.pdf"), True)
+        formulario.lstAdjuntos.SetSelected(formulario.lstAdjuntos.FindString("factura.pdf"), True)
         Dialogos.Cerrando(Sub() formulario.cmenviar.PerformClick())
         Assert.Equal({"factura.pdf"}, Archivos("SinProcesar"))
     End Sub
@@ -145,7 +145,7 @@ Public Class AddinTests
     Public Sub PreviewAbreElAdjuntoGuardadoConElVisorDeDigiGen()
         Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
         Dim formulario = AbrirAdjuntos(_presupuesto)
-        formulario.ListBox1.SetSelected(0, True)
+        formulario.lstAdjuntos.SetSelected(0, True)
         Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick()))
         Assert.Equal({Path.Combine(Path.GetTempPath(), "presupuesto.pdf")}, ArchivosDelVisor())
         Assert.True(formulario.IsDisposed)
@@ -156,7 +156,7 @@ Public Class AddinTests
         Registry.LocalMachine.CreateSubKey("SOFTWARE\Lorvivex\Digigen").SetValue("InstallPath", AppDomain.CurrentDomain.BaseDirectory)
         For Each elegido In {"albaran.pdf", "factura.pdf"}
             Dim formulario = AbrirAdjuntos(_respuesta, _factura)
-            formulario.ListBox1.SetSelected(formulario.ListBox1.FindString(elegido), True)
+            formulario.lstAdjuntos.SetSelected(formulario.lstAdjuntos.FindString(elegido), True)
             Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick()))
             Assert.Equal({Path.Combine(Path.GetTempPath(), elegido)}, ArchivosDelVisor())
         Next
@@ -166,7 +166,7 @@ Public Class AddinTests
     Public Sub PreviewSinDigiGenInstaladoDiceQueNoLoEncuentra()
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Lorvivex", False)
         Dim formulario = AbrirAdjuntos(_factura)
-        formulario.ListBox1.SetSelected(0, True)
+        formulario.lstAdjuntos.SetSelected(0, True)
         Dim avisos = Dialogos.Cerrando(Sub() formulario.cmpreview.PerformClick())
         Assert.Equal("No puedo localizar DigigenPreview. Pruebe a instalar Digigen.", Assert.Single(avisos))
         Assert.False(formulario.IsDisposed)
@@ -176,9 +176,9 @@ Public Class AddinTests
     Public Sub SeleccionarTodosYDeshacerSeleccion()
         Dim formulario = AbrirAdjuntos(_factura, _presupuesto)
         formulario.cmseleccionar.PerformClick()
-        Assert.Equal(3, formulario.ListBox1.SelectedItems.Count)
+        Assert.Equal(3, formulario.lstAdjuntos.SelectedItems.Count)
         formulario.cmdeseleccionar.PerformClick()
-        Assert.Empty(formulario.ListBox1.SelectedItems)
+        Assert.Empty(formulario.lstAdjuntos.SelectedItems)
     End Sub
 
     ''' <summary>Presses the ribbon's Guardar Mensaje button and answers SaveMessage with that button.</summary>
@@ -212,9 +212,9 @@ Public Class AddinTests
         File.WriteAllText(Path.Combine(_carpeta, "SinProcesar", "expediente.pdf"), "%PDF-1.4")
         Assert.Empty(Dialogos.Cerrando(Sub() _addin.ObtenerDesdeDigigenRibbonclick(New RibbonControl("Importar"))))
         Dim formulario = Application.OpenForms.OfType(Of FrmImportDigigen)().Single()
-        Dim documento = CType(Assert.Single(formulario.ListBox1.Items), DocumentoModel)
+        Dim documento = CType(Assert.Single(formulario.lstExpedientes.Items), DocumentoModel)
         Assert.Equal("expediente.pdf", documento.Name)
-        formulario.ListBox1.SetSelected(0, True)
+        formulario.lstExpedientes.SetSelected(0, True)
         Assert.Empty(Dialogos.Cerrando(Sub() formulario.cmcrear.PerformClick()))
         Dim correo = File.ReadAllText(Assert.Single(Directory.GetFiles(Path.Combine(_carpeta, "Correos"))))
         Assert.Contains("filename=expediente.pdf", correo)
