@@ -99,7 +99,7 @@ Public Class Addin
 
 
         CrearBarraDigiGen(commandBars, _btnBgDigiGen, _btnBgGuardarMensajes)
-        If (Convert.ToInt16((CType(Me.Application, NetOffice.OutlookApi.Application)).Version.Split(New Char() {"."c})(0)) > 11) Then
+        If (Convert.ToInt16(Me.Application.Version.Split(New Char() {"."c})(0)) > 11) Then
             commandBars("DigiGenBar").Visible = False
         End If
     End Sub
@@ -194,10 +194,10 @@ Public Class Addin
     ''' <summary>
     ''' If no method is marked as the register error handler, the exception goes no further.
     ''' </summary>
-    Private Shared Sub RaiseStaticErrorHandlerMethod(ByVal type As Type, ByVal methodKing As RegisterErrorMethodKind, ByVal ex As Exception)
+    Private Shared Sub RaiseStaticErrorHandlerMethod(ByVal type As Type, ByVal methodKind As RegisterErrorMethodKind, ByVal ex As Exception)
         Dim method As MethodInfo = AttributeHelper.GetRegisterErrorMethod(type)
         If (Not IsNothing(method)) Then
-            method.Invoke(Nothing, New Object() {methodKing, ex})
+            method.Invoke(Nothing, New Object() {methodKind, ex})
         End If
     End Sub
     ''' <summary>
@@ -234,8 +234,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.digigen_rojo24)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mascar24)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.digigen_rojo24)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mascar24)
                     ' This stores the mail index, which is -1 when no index is passed.
                     .DescriptionText = indicedeMail
                 End With
@@ -254,8 +254,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.mail2)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mailmask)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.mail2)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mailmask)
                     .TooltipText = "Guardar mensajes DigiGen"
                     .DescriptionText = indicedeMail
                 End With
@@ -273,8 +273,8 @@ Public Class Addin
                     .OnAction = "!<EMailStatsAddIn.Connect>"
                     .Visible = True
                     .BuiltInFace = True
-                    .Picture = Imagetopicture.ImageToIPicture(My.Resources.mail2)
-                    .Mask = Imagetopicture.ImageToIPicture(My.Resources.mailmask)
+                    .Picture = PictureConverter.ImageToIPicture(My.Resources.mail2)
+                    .Mask = PictureConverter.ImageToIPicture(My.Resources.mailmask)
                     .TooltipText = "Crear un nuevo correo con expedientes de Digigen"
                 End With
                 AddHandler _btnDigigenCrearCorreo.ClickEvent, AddressOf ImportarClick
@@ -342,7 +342,7 @@ Public Class Addin
     Private Sub MensajesClick(ByVal button As NetOffice.OfficeApi.CommandBarButton, ByRef canceldefault As Boolean)
         Try
 
-            Dim mensajesSeleccionados As List(Of NetOffice.OutlookApi.MailItem) = _digigenOutlook.ObtenerMensajesSeleccioandos
+            Dim mensajesSeleccionados As List(Of NetOffice.OutlookApi.MailItem) = _digigenOutlook.ObtenerMensajesSeleccionados
             If mensajesSeleccionados.Count = 0 Then
                 MessageBox.Show("No ha seleccionado ningún mensaje. Por favor, seleccione un mensaje",
                                 "No ha seleccionado mensaje", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -350,25 +350,25 @@ Public Class Addin
             End If
             Dim saveMessageDialog As New SaveMessage
             saveMessageDialog.ShowDialog()
-            Dim mensajesDlgResult As DialogResult = saveMessageDialog.ActionResult
+            Dim formatoElegido As Integer = saveMessageDialog.ActionResult
             saveMessageDialog.Close()
             saveMessageDialog.Dispose()
-            ' A result of -1 means the save dialog was cancelled. Abort selects .msg, and any
+            ' A result of -1 means the save dialog was cancelled. olMSG selects .msg, and any
             ' other result selects .txt.
-            If mensajesDlgResult = -1 Then
+            If formatoElegido = -1 Then
                 MessageBox.Show("Ha pulsado en cancelar", "El usuario ha cancelado", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            Dim formatFile As Integer = IIf(mensajesDlgResult = DialogResult.Abort, OlSaveAsType.olMSG, OlSaveAsType.olTXT)
+            Dim formatFile As Integer = IIf(formatoElegido = OlSaveAsType.olMSG, OlSaveAsType.olMSG, OlSaveAsType.olTXT)
             For Each mssg As NetOffice.OutlookApi.MailItem In mensajesSeleccionados
                 ' CreateDirectory does nothing when the folder already exists.
                 Dim tmp As String = System.IO.Path.GetTempPath()
                 System.IO.Directory.CreateDirectory(tmp)
                 ' The extension must match the format chosen above. "Re: Informe 3/5" becomes "Re
                 ' Informe 35.msg", and two messages with the same subject share one path.
-                Dim subject As String = Path.Combine(tmp, CleanFileName(mssg.Subject) & IIf(mensajesDlgResult = DialogResult.Abort, ".msg", ".txt"))
-                mssg.SaveAs(subject, formatFile)
-                _digigenOutlook.DigiGen.ProcesarArchivoDigiGen(subject, False, True, True, False)
+                Dim rutaArchivo As String = Path.Combine(tmp, CleanFileName(mssg.Subject) & IIf(formatoElegido = OlSaveAsType.olMSG, ".msg", ".txt"))
+                mssg.SaveAs(rutaArchivo, formatFile)
+                _digigenOutlook.DigiGen.ProcesarArchivoDigiGen(rutaArchivo, False, True, True, False)
             Next
 
         Catch ex As Exception
@@ -437,9 +437,8 @@ Public Class Addin
     ''' The command bar button is passed only to fit the signature. DigiGenClick never reads it.
     ''' </summary>
     Public Sub DigiGenRibbonclick(control As IRibbonControl)
-        Dim button As NetOffice.OfficeApi.CommandBarButton = _btnBgDigiGen
         Dim canceldefault As Boolean = False
-        DigiGenClick(button, canceldefault)
+        DigiGenClick(_btnBgDigiGen, canceldefault)
 
 
 
@@ -447,9 +446,8 @@ Public Class Addin
 
 
     Public Sub GuardarMensajesRibbonclick(control As IRibbonControl)
-        Dim button As NetOffice.OfficeApi.CommandBarButton = _btnBgGuardarMensajes
         Dim canceldefault As Boolean = False
-        MensajesClick(button, canceldefault)
+        MensajesClick(_btnBgGuardarMensajes, canceldefault)
 
     End Sub
     Public Sub ObtenerDesdeDigigenRibbonclick(control As IRibbonControl)

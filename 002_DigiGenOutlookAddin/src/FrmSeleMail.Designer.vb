@@ -23,29 +23,29 @@ Partial Class FrmSeleMail
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmSeleMail))
-        Me.ListBox1 = New System.Windows.Forms.ListBox()
+        Me.lstAdjuntos = New System.Windows.Forms.ListBox()
         Me.cmdigigen = New System.Windows.Forms.Button()
         Me.cmenviar = New System.Windows.Forms.Button()
         Me.cmsalir = New System.Windows.Forms.Button()
         Me.cmseleccionar = New System.Windows.Forms.Button()
         Me.cmdeseleccionar = New System.Windows.Forms.Button()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.cmpreview = New System.Windows.Forms.Button()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'ListBox1
+        'lstAdjuntos
         '
-        Me.ListBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ListBox1.FormattingEnabled = True
-        Me.ListBox1.HorizontalScrollbar = True
-        Me.ListBox1.ItemHeight = 25
-        Me.ListBox1.Location = New System.Drawing.Point(12, 83)
-        Me.ListBox1.Margin = New System.Windows.Forms.Padding(6)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
-        Me.ListBox1.Size = New System.Drawing.Size(832, 404)
-        Me.ListBox1.TabIndex = 0
+        Me.lstAdjuntos.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstAdjuntos.FormattingEnabled = True
+        Me.lstAdjuntos.HorizontalScrollbar = True
+        Me.lstAdjuntos.ItemHeight = 25
+        Me.lstAdjuntos.Location = New System.Drawing.Point(12, 83)
+        Me.lstAdjuntos.Margin = New System.Windows.Forms.Padding(6)
+        Me.lstAdjuntos.Name = "lstAdjuntos"
+        Me.lstAdjuntos.SelectionMode = System.Windows.Forms.SelectionMode.MultiSimple
+        Me.lstAdjuntos.Size = New System.Drawing.Size(832, 404)
+        Me.lstAdjuntos.TabIndex = 0
         '
         'cmdigigen
         '
@@ -103,28 +103,28 @@ Partial Class FrmSeleMail
         Me.PictureBox1.TabIndex = 7
         Me.PictureBox1.TabStop = False
         '
-        'Button1
+        'cmpreview
         '
-        Me.Button1.Location = New System.Drawing.Point(853, 207)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(124, 56)
-        Me.Button1.TabIndex = 8
-        Me.Button1.Text = "Abrir documentos en Digigen Preview"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.cmpreview.Location = New System.Drawing.Point(853, 207)
+        Me.cmpreview.Name = "cmpreview"
+        Me.cmpreview.Size = New System.Drawing.Size(124, 56)
+        Me.cmpreview.TabIndex = 8
+        Me.cmpreview.Text = "Abrir documentos en Digigen Preview"
+        Me.cmpreview.UseVisualStyleBackColor = True
         '
         'FrmSeleMail
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(989, 528)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.cmpreview)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.cmdeseleccionar)
         Me.Controls.Add(Me.cmseleccionar)
         Me.Controls.Add(Me.cmsalir)
         Me.Controls.Add(Me.cmenviar)
         Me.Controls.Add(Me.cmdigigen)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.lstAdjuntos)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -134,12 +134,12 @@ Partial Class FrmSeleMail
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents lstAdjuntos As System.Windows.Forms.ListBox
     Friend WithEvents cmdigigen As System.Windows.Forms.Button
     Friend WithEvents cmenviar As System.Windows.Forms.Button
     Friend WithEvents cmsalir As System.Windows.Forms.Button
     Friend WithEvents cmseleccionar As System.Windows.Forms.Button
     Friend WithEvents cmdeseleccionar As System.Windows.Forms.Button
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents cmpreview As System.Windows.Forms.Button
 End Class

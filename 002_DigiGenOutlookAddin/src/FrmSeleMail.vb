@@ -8,7 +8,7 @@ Public Class FrmSeleMail
     Dim _currentMessageList As List(Of CurrentMessageModel)
     Dim _colAdjuntos As Dictionary(Of String, List(Of Attachments))
 
-    Private _digiGenOutlooK As DigiGenOutlook
+    Private _digiGenOutlook As DigiGenOutlook
 
 
     Public Sub New(ByVal digiGenOutlook As DigiGenOutlook)
@@ -17,7 +17,7 @@ Public Class FrmSeleMail
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
-        _digiGenOutlooK = digiGenOutlook
+        _digiGenOutlook = digiGenOutlook
     End Sub
 
 
@@ -28,7 +28,7 @@ Public Class FrmSeleMail
     ''' </summary>
     Public Function ObtenerAdjuntosDeLaVentanaActiva() As Boolean
 
-        _currentMessageList = _digiGenOutlooK.ObtenerListaAdjuntosSeleccionVentanaActual
+        _currentMessageList = _digiGenOutlook.ObtenerListaAdjuntosSeleccionVentanaActual
 
         If _currentMessageList.Count = 0 Then
             Return False
@@ -42,9 +42,9 @@ Public Class FrmSeleMail
                 ' The click handlers split on that tab to find the owning message, so these
                 ' formats must stay in step.
                 If _currentMessageList.Count > 1 Then
-                    ListBox1.Items.Add(attachmentCurrentMessage.FileName + vbTab + "[Asunto]:" + currentSubject)
+                    lstAdjuntos.Items.Add(attachmentCurrentMessage.FileName + vbTab + "[Asunto]:" + currentSubject)
                 Else
-                    ListBox1.Items.Add(attachmentCurrentMessage.FileName)
+                    lstAdjuntos.Items.Add(attachmentCurrentMessage.FileName)
                 End If
             Next
         Next
@@ -62,17 +62,17 @@ Public Class FrmSeleMail
         ' registered even when nothing is selected.
         escan = CreateObject("ObmezaDigiGen.ClsEscanDigiGen")
 
-        If ListBox1.SelectedItems.Count = 0 Then
+        If lstAdjuntos.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
         Else
-            For Each irA As Object In Me.ListBox1.SelectedItems
+            For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
                 Dim attachs As Attachments
 
                 If _currentMessageList.Count > 1 Then
                     ' Takes the text after the tab and drops the 9-character prefix. For example,
                     ' "a.pdf" + tab + "[Asunto]:Factura" gives "Factura".
-                    Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                    Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                     ' Attachments come from the first message, in list order, with that subject.
                     attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                 Else
@@ -81,7 +81,7 @@ Public Class FrmSeleMail
 
                 For Each attach As Attachment In attachs
                     'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                    Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
+                    Dim selectedName As String = selectedItem.ToString.Split(vbTab)(0).Trim()
                     ' Only the attachment with the listed name is saved and processed.
                     If attach.FileName = selectedName Then
                         'Localizamos el directorio de temporales del SO
@@ -96,7 +96,7 @@ Public Class FrmSeleMail
             Next
         End If
         ' The selection is cleared whether or not anything was processed.
-        ListBox1.ClearSelected()
+        lstAdjuntos.ClearSelected()
     End Sub
 
     Private Sub cmenviar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmenviar.Click
@@ -111,16 +111,16 @@ Public Class FrmSeleMail
             'Obtenemos la carpeta de digigen donde las vamos a dejar
             Dim sCarpetaSinProcesarDigiGen As String = opcdg.GetCarpetaSinProcesarObmeza
 
-            If ListBox1.SelectedItems.Count = 0 Then
+            If lstAdjuntos.SelectedItems.Count = 0 Then
                 MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Else
 
-                For Each irA As Object In Me.ListBox1.SelectedItems
+                For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
                     Dim attachs As Attachments
 
                     If _currentMessageList.Count > 1 Then
-                        Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                        Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                         attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
                     Else
                         attachs = _currentMessageList.FirstOrDefault.Adjuntos
@@ -128,14 +128,14 @@ Public Class FrmSeleMail
 
                     For Each attach As Attachment In attachs
                         'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                        If attach.FileName = irA.ToString.Split(vbTab)(0).Trim() Then
+                        If attach.FileName = selectedItem.ToString.Split(vbTab)(0).Trim() Then
                             attach.SaveAsFile(Path.Combine(sCarpetaSinProcesarDigiGen, Path.GetFileName(attach.FileName)))
                         End If
                     Next
 
                 Next
                 MsgBox("Los archivos han sido enviados a la carpeta de Expedientes sin Procesar. Para poder procesarlos en otro momento deberá de recoger desde archivo en DigiGen.", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
-                ListBox1.ClearSelected()
+                lstAdjuntos.ClearSelected()
             End If
         Catch ex As Exception
             ' The loop stops at the first failure. Files already saved stay in the folder, and the
@@ -154,38 +154,38 @@ Public Class FrmSeleMail
 
 
     Private Sub cmdeseleccionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdeseleccionar.Click
-        ListBox1.ClearSelected()
+        lstAdjuntos.ClearSelected()
     End Sub
 
     Private Sub cmseleccionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmseleccionar.Click
         Dim i As Integer
-        For i = 0 To Me.ListBox1.Items.Count - 1
-            ListBox1.SetSelected(i, True)
+        For i = 0 To Me.lstAdjuntos.Items.Count - 1
+            lstAdjuntos.SetSelected(i, True)
         Next
         ' Focus moves to Procesar so Enter processes the full selection.
         cmdigigen.Focus()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub cmpreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmpreview.Click
         ' Preview takes a single document. A multiple selection is cleared rather than trimmed.
-        If ListBox1.SelectedItems.Count = 0 Then
+        If lstAdjuntos.SelectedItems.Count = 0 Then
             MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
             Return
-        ElseIf ListBox1.SelectedItems.Count > 1 Then
+        ElseIf lstAdjuntos.SelectedItems.Count > 1 Then
             MsgBox("Solo puede enviar a Digigen Preview un documento a la vez", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
-            ListBox1.ClearSelected()
+            lstAdjuntos.ClearSelected()
             Return
         End If
 
         Dim docPathBuilder As StringBuilder = New StringBuilder()
         Dim digigenPath As String = String.Empty
 
-        For Each irA As Object In Me.ListBox1.SelectedItems
+        For Each selectedItem As Object In Me.lstAdjuntos.SelectedItems
 
             Dim attachs As Attachments
 
             If _currentMessageList.Count > 1 Then
-                Dim selectedSubject = irA.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
+                Dim selectedSubject = selectedItem.ToString.Split(vbTab)(1).Remove(0, "[Asunto]:".Count())
                 attachs = _currentMessageList.Where(Function(f) f.Subject = selectedSubject).FirstOrDefault.Adjuntos
             Else
                 attachs = _currentMessageList.FirstOrDefault.Adjuntos
@@ -193,7 +193,7 @@ Public Class FrmSeleMail
 
             For Each attach As Attachment In attachs
                 'Buscamos el archivo seleccionado en la lista de adjuntos de Outlook
-                Dim selectedName As String = irA.ToString.Split(vbTab)(0).Trim()
+                Dim selectedName As String = selectedItem.ToString.Split(vbTab)(0).Trim()
                 If attach.FileName = selectedName Then
                     'Localizamos el directorio de temporales del SO
                     Dim tempFilePath As String = Path.Combine(Path.GetTempPath(), Path.GetFileName(attach.FileName))
