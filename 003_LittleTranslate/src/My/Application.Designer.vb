@@ -14,7 +14,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.WindowsApplication1.Form1
+            Me.MainForm = Global.LittleTranslate.Form1
         End Sub
     End Class
 End Namespace

@@ -6,9 +6,8 @@ Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Interop
 Imports TKMP
-Imports ProgressBar = LittleTranslate.ProgressBar
 
-Namespace WindowsApplication1
+Namespace LittleTranslate
 Public Class Form1
 
     Private Sub btn終了_Click(sender As Object, e As EventArgs) Handles btn終了.Click

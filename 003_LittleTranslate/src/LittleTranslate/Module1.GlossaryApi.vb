@@ -9,7 +9,7 @@ Imports System.Text
 Imports System.Text.Encoding
 Imports System.Threading.Tasks
 
-Namespace WindowsApplication1
+Namespace LittleTranslate
 Partial Module Module1
     ' Requestデータ要素クラス
     <DataContractAttribute()>

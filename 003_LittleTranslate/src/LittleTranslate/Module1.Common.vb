@@ -4,7 +4,7 @@ Imports System.Security.Cryptography
 Imports System.IO
 Imports System.Text
 
-Namespace WindowsApplication1
+Namespace LittleTranslate
 Partial Module Module1
     Public Const VERSION = "1_21"
 

@@ -1,4 +1,4 @@
-Namespace WindowsApplication1
+Namespace LittleTranslate
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form1
     Inherits System.Windows.Forms.Form
