@@ -161,7 +161,7 @@ Public Class TranslationTests
         Ui.OnUi(main, Sub()
                           main.txメール引用文字列.Text = "|"
                           Dim body = "Hi" & vbCrLf & "| ok" & vbCrLf & "Bye"
-                          marked = New Class3(main).exec本文引用解析変換(body)
+                          marked = New QuoteMarker(main).exec本文引用解析変換(body)
                       End Sub)
         Assert.Equal("Hi" & vbCrLf & "(○○○)" & vbCrLf & "ok" & vbCrLf & "(●●●)" & vbCrLf & "Bye", marked)
     End Sub

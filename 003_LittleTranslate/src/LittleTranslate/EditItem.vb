@@ -197,9 +197,9 @@ Public Class EditItem
             ' sentence.
             Dim str2 As String = 引用行の複数文分解(str, TransStatementSeparator, form)
             Dim strArr As String() = str2.Split(stmtSeparator(Lang))
-            ' One Class3 serves the whole body because it carries the quote state from one piece
+            ' One QuoteMarker serves the whole body because it carries the quote state from one piece
             ' to the next.
-            Dim ExClass As LittleTranslate.Class3 = New LittleTranslate.Class3(form)
+            Dim ExClass As LittleTranslate.QuoteMarker = New LittleTranslate.QuoteMarker(form)
             Dim ExString1 As String
             Dim ExString2 As String
             Dim regHeadNewLine As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("^(\r\n)+$")

@@ -7,7 +7,7 @@ Namespace LittleTranslate
 ''' Replaces quoted lines with marker lines before translation and puts the quote marks back
 ''' afterwards. The mode fields carry state between calls, so one instance serves one message.
 ''' </summary>
-Public Class Class3
+Public Class QuoteMarker
     Private 変換mode As String = "通常"
     Private 復元mode As String = "通常"
     Private reg引用符号 As Regex
