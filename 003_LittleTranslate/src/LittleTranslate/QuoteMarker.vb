@@ -57,12 +57,10 @@ Public Class QuoteMarker
                 End If
             End If
         Next
-        Dim TempStirng As String
         ' Every branch above starts with CRLF, so the match always succeeds and strips exactly one
         ' leading line break.
         Dim matches As MatchCollection = reg先頭に改行あり文字列.Matches(ret)
-        TempStirng = matches(0).Groups(1).Value
-        Return TempStirng
+        Return matches(0).Groups(1).Value
     End Function
 
     Public Function exec本文引用解析復元(ByRef lines As String) As String
@@ -115,10 +113,8 @@ Public Class QuoteMarker
             End If
 
         Next
-        Dim TempStirng As String
         Dim matches As MatchCollection = reg先頭に改行あり文字列.Matches(ret)
-        TempStirng = matches(0).Groups(1).Value
-        Return TempStirng
+        Return matches(0).Groups(1).Value
     End Function
 
 
