@@ -51,14 +51,14 @@ Public Class EditItem
                 ' The body is translated only when the subject succeeded. An empty subject returns
                 ' 0, so the body still runs.
                 If (result = 0) Then
-                    result = SndTRansIf(Me.objItem, Me.form, Me.lang, Me.reading)
+                    result = SetBody(Me.objItem, Me.form, Me.lang, Me.reading)
                 End If
             Else  '編集アイテムでない場合
                 '件名の翻訳
-                result = SndTRansSbj(Me.form.txOrgnSubj.Text, Me.form, Me.lang, Me.reading)
+                result = TranslateSubject(Me.form.txOrgnSubj.Text, Me.form, Me.lang, Me.reading)
                 If (result = 0) Then
                     '本文の翻訳
-                    result = SndTRans(Me.form.txOrgn.Text, Me.form, Me.lang, Me.reading)
+                    result = TranslateBody(Me.form.txOrgn.Text, Me.form, Me.lang, Me.reading)
                 End If
             End If
 
@@ -163,20 +163,20 @@ Public Class EditItem
         '件名
         SetTextTxOrgnSubj(objItem.Subject, form)
         ' The untranslated subject is shown before the request is sent.
-        Dim result As Integer = SndTRansSbj(objItem.Subject, form, Lang, Reading)
+        Dim result As Integer = TranslateSubject(objItem.Subject, form, Lang, Reading)
         Return result
     End Function
 
-    Private Shared Function SndTRansIf(objItem As Outlook._MailItem, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function SetBody(objItem As Outlook._MailItem, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         '本文の設定
         SetTextTxOrgn(objItem.Body, form)
-        Dim result As Integer = SndTRans(objItem.Body, form, Lang, Reading)
+        Dim result As Integer = TranslateBody(objItem.Body, form, Lang, Reading)
         Return result
     End Function
 
     '原文を変換して翻訳文に書き込む
     'str:原文字列
-    Private Shared Function SndTRansDeepLTest(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateBodyBySentence(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         Dim result As Integer
         ' Translates the body piece by piece. Quoted lines are turned into markers before sending
         ' and restored afterwards.
@@ -239,7 +239,7 @@ Public Class EditItem
                         transTarget = ExString1
                     End If
                 End If
-                result = SndTRansU(transTarget, ExString2, Lang, Reading, headerValueForReading)
+                result = TranslateText(transTarget, ExString2, Lang, Reading, headerValueForReading)
                 If result = 0 Then
                     ExString2 = ExClass.exec本文引用解析復元(ExString2)
                     SetTextTxBody(ExString2 & vbCrLf, form)
@@ -265,7 +265,7 @@ continue1:
 
     '原文を変換して翻訳文に書き込む
     'str:原文字列
-    Private Shared Function SndTRans(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateBody(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         ' The whole body goes in one request, and the result is appended to txBody.
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
@@ -274,7 +274,7 @@ continue1:
         End If
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
-        result = SndTRansU(str, str2, Lang, Reading, headerValueForReading)
+        result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
         If result = 0 Then
             SetTextTxBody(str2, form)
 
@@ -289,7 +289,7 @@ continue1:
     ''' Gets an OAuth token by form-encoded POST, then sends a translate GET with a Bearer header.
     ''' It returns 0 on success and 1 on any failure.
     ''' </summary>
-    Private Shared Function SndTRansU_Azure(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText_Azure(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         Dim reqStream As Stream = Nothing
         Dim reader As StreamReader = Nothing
@@ -384,7 +384,7 @@ continue1:
     'Transレートエンジン
     'DeepL API Document Sample Code
     '翻訳のための通信
-    Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
         ' Translates one text through DeepL. It returns 0 with the result in Trans, or 1 on any
         ' failure. headerValueForReading is not set here.
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
@@ -449,7 +449,7 @@ continue1:
     End Function
 
     '件名の翻訳
-    Private Shared Function SndTRansSbj(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateSubject(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         If (str = "") Then
@@ -458,7 +458,7 @@ continue1:
 
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
-        result = SndTRansU(str, str2, Lang, Reading, headerValueForReading)
+        result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
         If result = 0 Then
             SetTextTxSubject(str2, form)
             If Reading Then

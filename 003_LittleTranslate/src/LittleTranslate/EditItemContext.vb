@@ -29,16 +29,16 @@ Public Class EditItemContext
         Dim trans As String = ""
         Dim ret As String = ""
         Try
-            If SndTRansU(selectedText, trans, lang, False, ret) = 0 Then
+            If TranslateText(selectedText, trans, lang, False, ret) = 0 Then
                 MsgBox(trans, MsgBoxStyle.OkOnly, "試し翻訳の結果(Result)")
             End If
         Catch ex As Exception
             MsgBox("翻訳エラー[Translation Error]" & vbCrLf & "[詳細]" & vbCrLf & ex.Message)
         End Try
     End Sub
-    Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
         ' 0 means success. Any exception is passed on to the caller, which shows its message.
-        SndTRansU = 1
+        TranslateText = 1
         Dim v As New HTTP_TRANSE_LANG_FRTO
         Try
             ' Both ">" and full-width "＞" become "&gt;"; only half-width ">" is restored
@@ -78,9 +78,9 @@ Public Class EditItemContext
             If Trans = word Or Trans = "" Then
                 Trans = "?"
             End If
-            SndTRansU = 0
+            TranslateText = 0
         Catch ex As Exception
-            SndTRansU = 1
+            TranslateText = 1
             Throw
         End Try
     End Function
