@@ -43,7 +43,7 @@ Public Class EditItem
             If Me.wayOfTranslate = 1 Then
                 ' A wayOfTranslate of 1 reads the open mail item. Any other value uses the text
                 ' already typed into the form.
-                SetRecipent(Me.objItem, Me.form)
+                SetRecipient(Me.objItem, Me.form)
                 SetCC(Me.objItem, Me.form)
                 SetSender(Me.objItem, Me.form)
                 SetDeliveryTime(Me.objItem, Me.form)
@@ -82,7 +82,7 @@ Public Class EditItem
     ''' <summary>
     ''' Lists the To recipients as "Name&lt;Address&gt;;" entries in txRecipient.
     ''' </summary>
-    Private Shared Sub SetRecipent(objItem As Outlook._MailItem, ByVal form As Form1)
+    Private Shared Sub SetRecipient(objItem As Outlook._MailItem, ByVal form As Form1)
         Dim oRecips As Outlook.Recipients
         Dim oRecip As Outlook.Recipient
         Dim senderName As String
