@@ -11,15 +11,15 @@ Namespace LittleTranslate
 Public Class Form1
 
     Private Sub btn終了_Click(sender As Object, e As EventArgs) Handles btn終了.Click
-        Cose_Common()
+        Close_Common()
         Me.Close()
     End Sub
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        Cose_Common()
-        ' Closing always goes ahead, whatever happened in Cose_Common.
+        Close_Common()
+        ' Closing always goes ahead, whatever happened in Close_Common.
         e.Cancel = False
     End Sub
-    Public Sub Cose_Common()
+    Public Sub Close_Common()
         Dim progress As New ProgressBar
         ProgressStop = True
         ProgressBar.Main("　　サーバ接続を切断しています...")
@@ -38,7 +38,7 @@ Public Class Form1
         breakLoop = True
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btn翻訳Silent.Click
+    Private Sub btn翻訳Silent_Click(sender As Object, e As EventArgs) Handles btn翻訳Silent.Click
         If trialOver Then
             MsgBox("試用期間が超過しました。", vbOKOnly, "注意")
         Else
@@ -374,7 +374,7 @@ Public Class Form1
         Form3Front.Show()
     End Sub
 
-    Private Sub Form1EX_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Item order fixes the index: 0 is screen input, 1 is mail input. Translate tests for
         ' index 1.
         With cbTargetsOfTranslate
