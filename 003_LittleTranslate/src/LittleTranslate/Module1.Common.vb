@@ -164,7 +164,7 @@ Partial Module Module1
     End Sub
 
     Public Sub shapeFormRound(ByRef obj)
-        Dim r As Integer = INDX_LANG_RU_TO_JP
+        Dim r As Integer = 10
         Dim CustomForm As New System.Drawing.Drawing2D.GraphicsPath
         CustomForm.AddPie(0, 0, r * 2, r * 2, 180, 90)
         CustomForm.AddPie(obj.Width - (r * 2), 0, r * 2, r * 2, 270, 90)
