@@ -193,7 +193,7 @@ Partial Module Module1
 
                 While (Not parser.EndOfData)
                     Dim fields As String() = parser.ReadFields()
-                    If (ハッシュテーブル登録(fields) <> 0) Then Return ERR
+                    If (ハッシュテーブル登録(fields) <> OK) Then Return ERR
                 End While
             End Using
         Catch ex As Exception
