@@ -50,22 +50,22 @@ Public Class EditItem
                 result = SetSubject(Me.objItem, Me.form, Me.lang, Me.reading)
                 ' The body is translated only when the subject succeeded. An empty subject returns
                 ' 0, so the body still runs.
-                If (result = 0) Then
+                If (result = SUCCESS) Then
                     result = SetBody(Me.objItem, Me.form, Me.lang, Me.reading)
                 End If
             Else  '編集アイテムでない場合
                 '件名の翻訳
                 result = TranslateSubject(Me.form.txOrgnSubj.Text, Me.form, Me.lang, Me.reading)
-                If (result = 0) Then
+                If (result = SUCCESS) Then
                     '本文の翻訳
                     result = TranslateBody(Me.form.txOrgn.Text, Me.form, Me.lang, Me.reading)
                 End If
             End If
 
             '処理結果確認
-            If (result = 0) Then
+            If (result = SUCCESS) Then
                 MsgBox("翻訳が終了しました。", , "通知")
-            ElseIf (result = 3) Then
+            ElseIf (result = ERR_BREAK) Then
                 MsgBox("翻訳を中止しました。", , "通知")
             Else
                 MsgBox("通信エラーなどにより翻訳が終了しました。", , "通知")
@@ -185,7 +185,7 @@ Public Class EditItem
         Dim headerValueForReading As String
         Try
             If (str = "") Then
-                Return 0    '空白の場合
+                Return SUCCESS    '空白の場合
             End If
 
             Dim TransStatementSeparator As String
@@ -240,7 +240,7 @@ Public Class EditItem
                     End If
                 End If
                 result = TranslateText(transTarget, ExString2, Lang, Reading, headerValueForReading)
-                If result = 0 Then
+                If result = SUCCESS Then
                     ExString2 = ExClass.exec本文引用解析復元(ExString2)
                     SetTextTxBody(ExString2 & vbCrLf, form)
                     If Reading Then
@@ -252,13 +252,13 @@ Public Class EditItem
                 ' takes effect after the current piece.
                 Pause(100) '一文の翻訳の度に０．１秒の待機
                 If breakLoop Then
-                    Return 3    '翻訳を中止した場合
+                    Return ERR_BREAK    '翻訳を中止した場合
                 End If
 continue1:
             Next
             Return result
         Catch ex As Exception
-            Return 2
+            Return ERR_TRAN
         End Try
 
     End Function
@@ -270,12 +270,12 @@ continue1:
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         If (str = "") Then
-            Return 0    '空白の場合
+            Return SUCCESS    '空白の場合
         End If
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
         result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
-        If result = 0 Then
+        If result = SUCCESS Then
             SetTextTxBody(str2, form)
 
             If Reading Then
@@ -362,9 +362,9 @@ continue1:
             If Trans = word Or Trans = "" Then
                 Trans = "?"
             End If
-            Return 0
+            Return SUCCESS
         Catch ex As Exception
-            Return 1
+            Return ERR_COMM
         Finally
             If Not reader Is Nothing Then
                 reader.Close()
@@ -442,9 +442,9 @@ continue1:
                 Trans = "?"
             End If
 
-            Return 0
+            Return SUCCESS
         Catch ex As Exception
-            Return 1
+            Return ERR_COMM
         End Try
     End Function
 
@@ -453,13 +453,13 @@ continue1:
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         If (str = "") Then
-            Return 0    '空白の場合
+            Return SUCCESS    '空白の場合
         End If
 
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
         result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
-        If result = 0 Then
+        If result = SUCCESS Then
             SetTextTxSubject(str2, form)
             If Reading Then
                 SoundSpeakNew(str2, langFrTo.getValueTo(Lang))

@@ -29,7 +29,7 @@ Public Class EditItemContext
         Dim trans As String = ""
         Dim ret As String = ""
         Try
-            If TranslateText(selectedText, trans, lang, False, ret) = 0 Then
+            If TranslateText(selectedText, trans, lang, False, ret) = SUCCESS Then
                 MsgBox(trans, MsgBoxStyle.OkOnly, "試し翻訳の結果(Result)")
             End If
         Catch ex As Exception
@@ -38,7 +38,7 @@ Public Class EditItemContext
     End Sub
     Private Shared Function TranslateText(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
         ' 0 means success. Any exception is passed on to the caller, which shows its message.
-        TranslateText = 1
+        TranslateText = ERR_COMM
         Dim v As New HTTP_TRANSE_LANG_FRTO
         Try
             ' Both ">" and full-width "＞" become "&gt;"; only half-width ">" is restored
@@ -78,9 +78,9 @@ Public Class EditItemContext
             If Trans = word Or Trans = "" Then
                 Trans = "?"
             End If
-            TranslateText = 0
+            TranslateText = SUCCESS
         Catch ex As Exception
-            TranslateText = 1
+            TranslateText = ERR_COMM
             Throw
         End Try
     End Function
