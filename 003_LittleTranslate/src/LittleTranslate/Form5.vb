@@ -27,7 +27,7 @@ Public Class Form5
 
     Private Sub tsmi選択_Click(sender As Object, e As EventArgs) Handles tsmi選択.Click, lv受信メール一覧.DoubleClick, btn選択.Click
         If lv受信メール一覧.SelectedIndices.Count = 0 Then
-            MsgBox("翻訳する対象を選択してください。", 0, "注意")
+            MsgBox("翻訳する対象を選択してください。", vbOKOnly, "注意")
             Return
         End If
 
@@ -48,7 +48,7 @@ Public Class Form5
                 passwd = DecryptString(.SendSrvCredPassword, "study")
             End With
         Catch ex As Exception
-            MsgBox("設定ファイルの読み込みエラー", 0, "受信中の異常発生")
+            MsgBox("設定ファイルの読み込みエラー", vbOKOnly, "受信中の異常発生")
             Exit Sub
         End Try
 
@@ -65,7 +65,7 @@ Public Class Form5
                 AddHandler client.CertificateValidation, AddressOf pop_CertificateValidation
             End If
             If Not client.Connect Then
-                MsgBox("サーバ接続失敗", 0, "受信中の異常発生")
+                MsgBox("サーバ接続失敗", vbOKOnly, "受信中の異常発生")
                 Exit Sub
             End If
 
@@ -73,7 +73,7 @@ Public Class Form5
             Dim mailData1 As MailData = client.MailDatas(i)
 
             If Not mailData1.ReadHeader() Then
-                MsgBox("データ受信に失敗しました", 0, "受信中の異常発生")
+                MsgBox("データ受信に失敗しました", vbOKOnly, "受信中の異常発生")
             Else
                 Dim stream1 As Stream = mailData1.HeaderStream
                 Dim reader1 As New TKMP.Reader.MailReader(stream1, True)
@@ -86,7 +86,7 @@ Public Class Form5
             End If
 
             If Not mailData1.ReadBody() Then
-                MsgBox("データ受信に失敗しました", 0, "受信中の異常発生")
+                MsgBox("データ受信に失敗しました", vbOKOnly, "受信中の異常発生")
             Else
                 Dim reader1 As New TKMP.Reader.MailReader(mailData1.DataStream)
                 Form1.txOrgn.Text = reader1.MainText.Replace(vbLf, vbCrLf)
@@ -106,7 +106,7 @@ Public Class Form5
             Me.Close()
 
         Catch ex As Exception
-            MsgBox("メール受信中にエラーが発生しました。", 0, "受信中の異常発生")
+            MsgBox("メール受信中にエラーが発生しました。", vbOKOnly, "受信中の異常発生")
             Return
         Finally
             If Not client Is Nothing Then client.Close()
@@ -140,7 +140,7 @@ Public Class Form5
                 passwd = DecryptString(.SendSrvCredPassword, "study")
             End With
         Catch ex As Exception
-            MsgBox("設定ファイルの読み込みエラー", 0, "受信中の異常発生")
+            MsgBox("設定ファイルの読み込みエラー", vbOKOnly, "受信中の異常発生")
             Exit Sub
         End Try
 
@@ -161,7 +161,7 @@ Public Class Form5
             End If
             If Not popSaved.Connect Then
                 ProgressStop = False
-                MsgBox("サーバ接続失敗", 0, "受信中の異常発生")
+                MsgBox("サーバ接続失敗", vbOKOnly, "受信中の異常発生")
                 Return
             End If
 
@@ -188,8 +188,8 @@ Public Class Form5
         Catch ex As Exception
             ProgressStop = False
             If popSaved IsNot Nothing Then popSaved.Close() : popSaved = Nothing
-            MsgBox("メール受信中にエラーが発生しました。", 0, "受信中の異常発生")
-            MsgBox(ex.Message, 0, "受信中の異常発生")
+            MsgBox("メール受信中にエラーが発生しました。", vbOKOnly, "受信中の異常発生")
+            MsgBox(ex.Message, vbOKOnly, "受信中の異常発生")
             Return
         End Try
 
@@ -277,14 +277,14 @@ Public Class Form5
 
     Private Sub btn削除_Click(sender As Object, e As EventArgs) Handles btn削除.Click
         If popSaved Is Nothing Then
-            MsgBox("削除する前にメールサーバと同期をとる必要があります。" + vbCrLf + "最新化ボタンをクリックして最新メールを受信してから" + vbCrLf + "削除操作してください。", 0, "注意")
+            MsgBox("削除する前にメールサーバと同期をとる必要があります。" + vbCrLf + "最新化ボタンをクリックして最新メールを受信してから" + vbCrLf + "削除操作してください。", vbOKOnly, "注意")
             Return
         End If
         If lv受信メール一覧.SelectedIndices.Count = 0 Then
-            MsgBox("削除する対象のメールをマウス選択してください。", 0, "注意")
+            MsgBox("削除する対象のメールをマウス選択してください。", vbOKOnly, "注意")
             Return
         End If
-        If MsgBoxResult.Ok = MsgBox("受信メールを削除しますか？", 1, "確認") Then
+        If MsgBoxResult.Ok = MsgBox("受信メールを削除しますか？", vbOKCancel, "確認") Then
             Try
                 For ix As Integer = lv受信メール一覧.SelectedIndices.Count - 1 To 0 Step -1
                     Dim mailData() As String = ReceivedMailsTemp.Item(lv受信メール一覧.SelectedIndices(ix)).Split(":")
@@ -296,7 +296,7 @@ Public Class Form5
                 Settings.SaveToXmlFile()
             Catch ex As Exception
                 popSaved.Close() : popSaved = Nothing
-                MsgBox("メール削除中に異常検出しました。" + vbCrLf + "しばらくしてから最新化ボタンでメールを受信しなおしてください。", 0, "注意")
+                MsgBox("メール削除中に異常検出しました。" + vbCrLf + "しばらくしてから最新化ボタンでメールを受信しなおしてください。", vbOKOnly, "注意")
             End Try
         End If
     End Sub
