@@ -391,8 +391,6 @@ continue1:
         Try
             ' Both ASCII and full-width '>' are sent as "&gt;" and come back as ASCII '>'.
             word = word.Replace(">", "&gt;").Replace("＞", "&gt;")
-            ' DeepLの認証キーを設定
-            Dim authKey As String = "YOUR_DEEPL_AUTH_KEY"
 
             Dim options As TranslatorOptions = New TranslatorOptions()
             ' There are up to 5 network retries, each with a 10-second connection timeout.
@@ -416,7 +414,7 @@ continue1:
                 End If
             Next
 
-            Dim deeplTranslator As New DeepL.Translator(authKey, options)
+            Dim deeplTranslator As New DeepL.Translator(DeepL_Auth_Key, options)
 
             '翻訳のための通信を開始
             Dim transTask As Task(Of DeepL.Model.TextResult)

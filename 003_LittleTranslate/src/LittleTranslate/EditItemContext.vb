@@ -47,15 +47,13 @@ Public Class EditItemContext
             word = word.Replace("＞", "&gt;")
 
             Dim ret As DeepL.Model.TextResult
-            Dim DeepL_auth_key As String
-            DeepL_auth_key = "YOUR_DEEPL_AUTH_KEY"
             ' Up to 5 retries, each connection attempt limited to 10 seconds.
             Dim options As New DeepL.TranslatorOptions() With {
                 .MaximumNetworkRetries = 5,
                 .PerRetryConnectionTimeout = TimeSpan.FromSeconds(10)
             }
             If Settings.Instance.DeepLServerUrl <> "" Then options.ServerUrl = Settings.Instance.DeepLServerUrl
-            Dim translator As New DeepL.Translator(DeepL_auth_key, options)
+            Dim translator As New DeepL.Translator(DeepL_Auth_Key, options)
             Dim ret2 As Task(Of DeepL.Model.TextResult) = translator.TranslateTextAsync(
     word,
     v.getValueFrom(lang),
