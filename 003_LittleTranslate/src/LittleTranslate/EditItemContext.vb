@@ -18,7 +18,6 @@ Public Class EditItemContext
     Friend selectedText As String
     Public Sub main()
         Dim sr As Thread
-        Dim trans0 As String
 
         ' The blocking wait and the message box run on this worker thread, so main returns at
         ' once.

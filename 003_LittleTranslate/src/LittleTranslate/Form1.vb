@@ -20,7 +20,6 @@ Public Class Form1
         e.Cancel = False
     End Sub
     Public Sub Close_Common()
-        Dim progress As New ProgressBar
         ProgressStop = True
         ProgressBar.Main("　　サーバ接続を切断しています...")
         ' The exit button reaches this twice: once directly and again through FormClosing. So this
@@ -369,7 +368,6 @@ Public Class Form1
     End Sub
 
     Private Sub btn設定_Click_1(sender As Object, e As EventArgs) Handles btn設定.Click
-        Dim setting As New Form3Front
         Form3Front.StartPosition = FormStartPosition.CenterScreen
         Form3Front.Show()
     End Sub
@@ -478,7 +476,6 @@ Public Class Form1
             End If
         End With
         '以下、送受信メールのリストをXMLファイルからリロードし、一時保存領域に保持する'
-        Dim progress As New ProgressBar
         ProgressStop = True
         ProgressBar.Main("送受信済みメールを復元しています...")
         ' Both in-memory lists are rebuilt from scratch on every load. They hold decrypted copies

@@ -3,7 +3,6 @@ Public Class Form4
     Dim oldColor As Color
     Private Sub Form4_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Settings.Instance.SendedMails Is Nothing = False Then
-            Dim p As New ProgressBar
             ' While ProgressStop is True the busy window keeps animating; setting it False closes
             ' that window on its next timer tick.
             ProgressStop = True

@@ -144,7 +144,6 @@ Public Class Form5
             Exit Sub
         End Try
 
-        Dim progressForm As LittleTranslate.ProgressBar = New ProgressBar()
         ProgressStop = True
         LittleTranslate.ProgressBar.Main("　　メール受信しています...")
 
@@ -200,7 +199,6 @@ Public Class Form5
     End Sub
 
     Private Sub DisplayReceivedMails()
-        Dim progressForm As LittleTranslate.ProgressBar = New ProgressBar()
         ProgressStop = True
         LittleTranslate.ProgressBar.Main("受信済みメールを復元しています...")
 
