@@ -163,15 +163,13 @@ Public Class EditItem
         '件名
         SetTextTxOrgnSubj(objItem.Subject, form)
         ' The untranslated subject is shown before the request is sent.
-        Dim result As Integer = TranslateSubject(objItem.Subject, form, Lang, Reading)
-        Return result
+        Return TranslateSubject(objItem.Subject, form, Lang, Reading)
     End Function
 
     Private Shared Function SetBody(objItem As Outlook._MailItem, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         '本文の設定
         SetTextTxOrgn(objItem.Body, form)
-        Dim result As Integer = TranslateBody(objItem.Body, form, Lang, Reading)
-        Return result
+        Return TranslateBody(objItem.Body, form, Lang, Reading)
     End Function
 
     '原文を変換して翻訳文に書き込む

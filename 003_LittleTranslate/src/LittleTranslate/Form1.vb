@@ -260,10 +260,8 @@ Public Class Form1
                 For i = 1 To count
                     message.CC.Add(New System.Net.Mail.MailAddress(mailCCList(i - 1), nameCCList(i - 1), encoding))
                 Next
-                Dim mySubject As String = txSubject.Text.Trim
-                message.Subject = mySubject
-                Dim myBody As String = txBody.Text
-                message.Body = myBody
+                message.Subject = txSubject.Text.Trim
+                message.Body = txBody.Text
 
                 'SmtpClientオブジェクトを作成
                 Dim client As New System.Net.Mail.SmtpClient()
