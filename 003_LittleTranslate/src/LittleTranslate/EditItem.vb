@@ -43,29 +43,29 @@ Public Class EditItem
             If Me.wayOfTranslate = 1 Then
                 ' A wayOfTranslate of 1 reads the open mail item. Any other value uses the text
                 ' already typed into the form.
-                SetRecipent(Me.objItem, Me.form)
+                SetRecipient(Me.objItem, Me.form)
                 SetCC(Me.objItem, Me.form)
                 SetSender(Me.objItem, Me.form)
                 SetDeliveryTime(Me.objItem, Me.form)
                 result = SetSubject(Me.objItem, Me.form, Me.lang, Me.reading)
                 ' The body is translated only when the subject succeeded. An empty subject returns
                 ' 0, so the body still runs.
-                If (result = 0) Then
-                    result = SndTRansIf(Me.objItem, Me.form, Me.lang, Me.reading)
+                If (result = SUCCESS) Then
+                    result = SetBody(Me.objItem, Me.form, Me.lang, Me.reading)
                 End If
             Else  '編集アイテムでない場合
                 '件名の翻訳
-                result = SndTRansSbj(Me.form.txOrgnSubj.Text, Me.form, Me.lang, Me.reading)
-                If (result = 0) Then
+                result = TranslateSubject(Me.form.txOrgnSubj.Text, Me.form, Me.lang, Me.reading)
+                If (result = SUCCESS) Then
                     '本文の翻訳
-                    result = SndTRans(Me.form.txOrgn.Text, Me.form, Me.lang, Me.reading)
+                    result = TranslateBody(Me.form.txOrgn.Text, Me.form, Me.lang, Me.reading)
                 End If
             End If
 
             '処理結果確認
-            If (result = 0) Then
+            If (result = SUCCESS) Then
                 MsgBox("翻訳が終了しました。", , "通知")
-            ElseIf (result = 3) Then
+            ElseIf (result = ERR_BREAK) Then
                 MsgBox("翻訳を中止しました。", , "通知")
             Else
                 MsgBox("通信エラーなどにより翻訳が終了しました。", , "通知")
@@ -82,7 +82,7 @@ Public Class EditItem
     ''' <summary>
     ''' Lists the To recipients as "Name&lt;Address&gt;;" entries in txRecipient.
     ''' </summary>
-    Private Shared Sub SetRecipent(objItem As Outlook._MailItem, ByVal form As Form1)
+    Private Shared Sub SetRecipient(objItem As Outlook._MailItem, ByVal form As Form1)
         Dim oRecips As Outlook.Recipients
         Dim oRecip As Outlook.Recipient
         Dim senderName As String
@@ -163,20 +163,18 @@ Public Class EditItem
         '件名
         SetTextTxOrgnSubj(objItem.Subject, form)
         ' The untranslated subject is shown before the request is sent.
-        Dim result As Integer = SndTRansSbj(objItem.Subject, form, Lang, Reading)
-        Return result
+        Return TranslateSubject(objItem.Subject, form, Lang, Reading)
     End Function
 
-    Private Shared Function SndTRansIf(objItem As Outlook._MailItem, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function SetBody(objItem As Outlook._MailItem, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         '本文の設定
         SetTextTxOrgn(objItem.Body, form)
-        Dim result As Integer = SndTRans(objItem.Body, form, Lang, Reading)
-        Return result
+        Return TranslateBody(objItem.Body, form, Lang, Reading)
     End Function
 
     '原文を変換して翻訳文に書き込む
     'str:原文字列
-    Private Shared Function SndTRansDeepLTest(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateBodyBySentence(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         Dim result As Integer
         ' Translates the body piece by piece. Quoted lines are turned into markers before sending
         ' and restored afterwards.
@@ -185,7 +183,7 @@ Public Class EditItem
         Dim headerValueForReading As String
         Try
             If (str = "") Then
-                Return 0    '空白の場合
+                Return SUCCESS    '空白の場合
             End If
 
             Dim TransStatementSeparator As String
@@ -197,9 +195,9 @@ Public Class EditItem
             ' sentence.
             Dim str2 As String = 引用行の複数文分解(str, TransStatementSeparator, form)
             Dim strArr As String() = str2.Split(stmtSeparator(Lang))
-            ' One Class3 serves the whole body because it carries the quote state from one piece
+            ' One QuoteMarker serves the whole body because it carries the quote state from one piece
             ' to the next.
-            Dim ExClass As LittleTranslate.Class3 = New LittleTranslate.Class3(form)
+            Dim ExClass As LittleTranslate.QuoteMarker = New LittleTranslate.QuoteMarker(form)
             Dim ExString1 As String
             Dim ExString2 As String
             Dim regHeadNewLine As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("^(\r\n)+$")
@@ -239,8 +237,8 @@ Public Class EditItem
                         transTarget = ExString1
                     End If
                 End If
-                result = SndTRansU(transTarget, ExString2, Lang, Reading, headerValueForReading)
-                If result = 0 Then
+                result = TranslateText(transTarget, ExString2, Lang, Reading, headerValueForReading)
+                If result = SUCCESS Then
                     ExString2 = ExClass.exec本文引用解析復元(ExString2)
                     SetTextTxBody(ExString2 & vbCrLf, form)
                     If Reading Then
@@ -252,30 +250,30 @@ Public Class EditItem
                 ' takes effect after the current piece.
                 Pause(100) '一文の翻訳の度に０．１秒の待機
                 If breakLoop Then
-                    Return 3    '翻訳を中止した場合
+                    Return ERR_BREAK    '翻訳を中止した場合
                 End If
 continue1:
             Next
             Return result
         Catch ex As Exception
-            Return 2
+            Return ERR_TRAN
         End Try
 
     End Function
 
     '原文を変換して翻訳文に書き込む
     'str:原文字列
-    Private Shared Function SndTRans(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateBody(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         ' The whole body goes in one request, and the result is appended to txBody.
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         If (str = "") Then
-            Return 0    '空白の場合
+            Return SUCCESS    '空白の場合
         End If
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
-        result = SndTRansU(str, str2, Lang, Reading, headerValueForReading)
-        If result = 0 Then
+        result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
+        If result = SUCCESS Then
             SetTextTxBody(str2, form)
 
             If Reading Then
@@ -289,7 +287,7 @@ continue1:
     ''' Gets an OAuth token by form-encoded POST, then sends a translate GET with a Bearer header.
     ''' It returns 0 on success and 1 on any failure.
     ''' </summary>
-    Private Shared Function SndTRansU_Azure(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText_Azure(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         Dim reqStream As Stream = Nothing
         Dim reader As StreamReader = Nothing
@@ -362,9 +360,9 @@ continue1:
             If Trans = word Or Trans = "" Then
                 Trans = "?"
             End If
-            Return 0
+            Return SUCCESS
         Catch ex As Exception
-            Return 1
+            Return ERR_COMM
         Finally
             If Not reader Is Nothing Then
                 reader.Close()
@@ -384,15 +382,13 @@ continue1:
     'Transレートエンジン
     'DeepL API Document Sample Code
     '翻訳のための通信
-    Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText(ByVal word As String, ByRef Trans As String, ByVal lang As Integer, ByVal Reading As Boolean, ByRef headerValueForReading As String) As Integer
         ' Translates one text through DeepL. It returns 0 with the result in Trans, or 1 on any
         ' failure. headerValueForReading is not set here.
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         Try
             ' Both ASCII and full-width '>' are sent as "&gt;" and come back as ASCII '>'.
             word = word.Replace(">", "&gt;").Replace("＞", "&gt;")
-            ' DeepLの認証キーを設定
-            Dim authKey As String = "YOUR_DEEPL_AUTH_KEY"
 
             Dim options As TranslatorOptions = New TranslatorOptions()
             ' There are up to 5 network retries, each with a 10-second connection timeout.
@@ -416,7 +412,7 @@ continue1:
                 End If
             Next
 
-            Dim deeplTranslator As New DeepL.Translator(authKey, options)
+            Dim deeplTranslator As New DeepL.Translator(DeepL_Auth_Key, options)
 
             '翻訳のための通信を開始
             Dim transTask As Task(Of DeepL.Model.TextResult)
@@ -442,24 +438,24 @@ continue1:
                 Trans = "?"
             End If
 
-            Return 0
+            Return SUCCESS
         Catch ex As Exception
-            Return 1
+            Return ERR_COMM
         End Try
     End Function
 
     '件名の翻訳
-    Private Shared Function SndTRansSbj(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
+    Private Shared Function TranslateSubject(str As String, ByVal form As Form1, ByVal Lang As Integer, ByVal Reading As Boolean) As Integer
         Dim result As Integer
         Dim langFrTo As LittleTranslate.HTTP_TRANSE_LANG_FRTO = New LittleTranslate.HTTP_TRANSE_LANG_FRTO
         If (str = "") Then
-            Return 0    '空白の場合
+            Return SUCCESS    '空白の場合
         End If
 
         Dim str2 As String = ""
         Dim headerValueForReading As String = ""
-        result = SndTRansU(str, str2, Lang, Reading, headerValueForReading)
-        If result = 0 Then
+        result = TranslateText(str, str2, Lang, Reading, headerValueForReading)
+        If result = SUCCESS Then
             SetTextTxSubject(str2, form)
             If Reading Then
                 SoundSpeakNew(str2, langFrTo.getValueTo(Lang))

@@ -18,7 +18,6 @@ Public Class EditItemContext
     Friend selectedText As String
     Public Sub main()
         Dim sr As Thread
-        Dim trans0 As String
 
         ' The blocking wait and the message box run on this worker thread, so main returns at
         ' once.
@@ -29,16 +28,16 @@ Public Class EditItemContext
         Dim trans As String = ""
         Dim ret As String = ""
         Try
-            If SndTRansU(selectedText, trans, lang, False, ret) = 0 Then
+            If TranslateText(selectedText, trans, lang, False, ret) = SUCCESS Then
                 MsgBox(trans, MsgBoxStyle.OkOnly, "試し翻訳の結果(Result)")
             End If
         Catch ex As Exception
             MsgBox("翻訳エラー[Translation Error]" & vbCrLf & "[詳細]" & vbCrLf & ex.Message)
         End Try
     End Sub
-    Private Shared Function SndTRansU(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
+    Private Shared Function TranslateText(ByVal word As String, ByRef Trans As String, lang As Integer, reading As Boolean, ByRef headerValueForReading As String) As Integer
         ' 0 means success. Any exception is passed on to the caller, which shows its message.
-        SndTRansU = 1
+        TranslateText = ERR_COMM
         Dim v As New HTTP_TRANSE_LANG_FRTO
         Try
             ' Both ">" and full-width "＞" become "&gt;"; only half-width ">" is restored
@@ -47,15 +46,13 @@ Public Class EditItemContext
             word = word.Replace("＞", "&gt;")
 
             Dim ret As DeepL.Model.TextResult
-            Dim DeepL_auth_key As String
-            DeepL_auth_key = "YOUR_DEEPL_AUTH_KEY"
             ' Up to 5 retries, each connection attempt limited to 10 seconds.
             Dim options As New DeepL.TranslatorOptions() With {
                 .MaximumNetworkRetries = 5,
                 .PerRetryConnectionTimeout = TimeSpan.FromSeconds(10)
             }
             If Settings.Instance.DeepLServerUrl <> "" Then options.ServerUrl = Settings.Instance.DeepLServerUrl
-            Dim translator As New DeepL.Translator(DeepL_auth_key, options)
+            Dim translator As New DeepL.Translator(DeepL_Auth_Key, options)
             Dim ret2 As Task(Of DeepL.Model.TextResult) = translator.TranslateTextAsync(
     word,
     v.getValueFrom(lang),
@@ -78,9 +75,9 @@ Public Class EditItemContext
             If Trans = word Or Trans = "" Then
                 Trans = "?"
             End If
-            SndTRansU = 0
+            TranslateText = SUCCESS
         Catch ex As Exception
-            SndTRansU = 1
+            TranslateText = ERR_COMM
             Throw
         End Try
     End Function

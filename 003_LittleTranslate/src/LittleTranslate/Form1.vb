@@ -6,22 +6,20 @@ Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Interop
 Imports TKMP
-Imports ProgressBar = LittleTranslate.ProgressBar
 
-Namespace WindowsApplication1
+Namespace LittleTranslate
 Public Class Form1
 
     Private Sub btn終了_Click(sender As Object, e As EventArgs) Handles btn終了.Click
-        Cose_Common()
+        Close_Common()
         Me.Close()
     End Sub
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        Cose_Common()
-        ' Closing always goes ahead, whatever happened in Cose_Common.
+        Close_Common()
+        ' Closing always goes ahead, whatever happened in Close_Common.
         e.Cancel = False
     End Sub
-    Public Sub Cose_Common()
-        Dim progress As New ProgressBar
+    Public Sub Close_Common()
         ProgressStop = True
         ProgressBar.Main("　　サーバ接続を切断しています...")
         ' The exit button reaches this twice: once directly and again through FormClosing. So this
@@ -39,7 +37,7 @@ Public Class Form1
         breakLoop = True
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btn翻訳Silent.Click
+    Private Sub btn翻訳Silent_Click(sender As Object, e As EventArgs) Handles btn翻訳Silent.Click
         If trialOver Then
             MsgBox("試用期間が超過しました。", vbOKOnly, "注意")
         Else
@@ -262,10 +260,8 @@ Public Class Form1
                 For i = 1 To count
                     message.CC.Add(New System.Net.Mail.MailAddress(mailCCList(i - 1), nameCCList(i - 1), encoding))
                 Next
-                Dim mySubject As String = txSubject.Text.Trim
-                message.Subject = mySubject
-                Dim myBody As String = txBody.Text
-                message.Body = myBody
+                message.Subject = txSubject.Text.Trim
+                message.Body = txBody.Text
 
                 'SmtpClientオブジェクトを作成
                 Dim client As New System.Net.Mail.SmtpClient()
@@ -370,12 +366,11 @@ Public Class Form1
     End Sub
 
     Private Sub btn設定_Click_1(sender As Object, e As EventArgs) Handles btn設定.Click
-        Dim setting As New Form3Front
         Form3Front.StartPosition = FormStartPosition.CenterScreen
         Form3Front.Show()
     End Sub
 
-    Private Sub Form1EX_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Item order fixes the index: 0 is screen input, 1 is mail input. Translate tests for
         ' index 1.
         With cbTargetsOfTranslate
@@ -479,7 +474,6 @@ Public Class Form1
             End If
         End With
         '以下、送受信メールのリストをXMLファイルからリロードし、一時保存領域に保持する'
-        Dim progress As New ProgressBar
         ProgressStop = True
         ProgressBar.Main("送受信済みメールを復元しています...")
         ' Both in-memory lists are rebuilt from scratch on every load. They hold decrypted copies

@@ -7,7 +7,7 @@ Namespace LittleTranslate
 ''' Replaces quoted lines with marker lines before translation and puts the quote marks back
 ''' afterwards. The mode fields carry state between calls, so one instance serves one message.
 ''' </summary>
-Public Class Class3
+Public Class QuoteMarker
     Private 変換mode As String = "通常"
     Private 復元mode As String = "通常"
     Private reg引用符号 As Regex
@@ -57,12 +57,10 @@ Public Class Class3
                 End If
             End If
         Next
-        Dim TempStirng As String
         ' Every branch above starts with CRLF, so the match always succeeds and strips exactly one
         ' leading line break.
         Dim matches As MatchCollection = reg先頭に改行あり文字列.Matches(ret)
-        TempStirng = matches(0).Groups(1).Value
-        Return TempStirng
+        Return matches(0).Groups(1).Value
     End Function
 
     Public Function exec本文引用解析復元(ByRef lines As String) As String
@@ -115,10 +113,8 @@ Public Class Class3
             End If
 
         Next
-        Dim TempStirng As String
         Dim matches As MatchCollection = reg先頭に改行あり文字列.Matches(ret)
-        TempStirng = matches(0).Groups(1).Value
-        Return TempStirng
+        Return matches(0).Groups(1).Value
     End Function
 
 

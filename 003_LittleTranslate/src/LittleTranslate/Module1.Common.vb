@@ -4,7 +4,7 @@ Imports System.Security.Cryptography
 Imports System.IO
 Imports System.Text
 
-Namespace WindowsApplication1
+Namespace LittleTranslate
 Partial Module Module1
     Public Const VERSION = "1_21"
 
@@ -164,7 +164,7 @@ Partial Module Module1
     End Sub
 
     Public Sub shapeFormRound(ByRef obj)
-        Dim r As Integer = INDX_LANG_RU_TO_JP
+        Dim r As Integer = 10
         Dim CustomForm As New System.Drawing.Drawing2D.GraphicsPath
         CustomForm.AddPie(0, 0, r * 2, r * 2, 180, 90)
         CustomForm.AddPie(obj.Width - (r * 2), 0, r * 2, r * 2, 270, 90)
@@ -193,7 +193,7 @@ Partial Module Module1
 
                 While (Not parser.EndOfData)
                     Dim fields As String() = parser.ReadFields()
-                    If (ハッシュテーブル登録(fields) <> 0) Then Return ERR
+                    If (ハッシュテーブル登録(fields) <> OK) Then Return ERR
                 End While
             End Using
         Catch ex As Exception
